@@ -19,10 +19,10 @@ Partial Public Class 考试界面
     Dim p14 As XNamespace = "http://schemas.microsoft.com/office/powerpoint/2010/main"
     Dim mc As XNamespace = "http://schemas.openxmlformats.org/markup-compatibility/2006"
     Dim testnum As Integer = 0
-    Dim wordApp As Word.Application
-    Dim worddoc As Word.Document
-    Dim ExcelApp As Excel.Application
-    Dim excelwkb As Excel.Workbook
+    Dim wordApp As Microsoft.Office.Interop.Word.Application
+    Dim worddoc As Microsoft.Office.Interop.Word.Document
+    Dim ExcelApp As Microsoft.Office.Interop.Excel.Application
+    Dim excelwkb As Microsoft.Office.Interop.Excel.Workbook
     Dim pptApp As PowerPoint.Application
     Dim pptpre As PowerPoint.Presentation
     Dim appPath As String = ""
@@ -127,6 +127,8 @@ Partial Public Class 考试界面
             ' For student number A01 this loads "ti\A01peizhi.xxx" under the application folder.
             Dim pzpath = appPath & "ti\" & stunum2 & "peizhi.xxx"
             pz = XDocument.Load(pzpath)
+            Dim xmlpath = appPath & "ti\" & stunum & "ti.xxx"
+            xmlti = XDocument.Load(xmlpath)
             ' Kills every running Word process before opening the exam file. Any unsaved work in
             ' those instances is lost.
             closeallword()
@@ -141,7 +143,7 @@ Partial Public Class 考试界面
     End Sub
 
     '下一题
-    Private Sub Button2_Click(sender As Object, e As EventArgs)
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Try
 
 
@@ -197,6 +199,66 @@ Partial Public Class 考试界面
         Catch ex As Exception
         End Try
     End Sub
+    ''' <summary>
+    ''' Pins the form where Load put it, as word_LocationChanged does for the word form.
+    ''' </summary>
+    Private Sub 考试界面_LocationChanged(sender As Object, e As EventArgs) Handles Me.LocationChanged
+        Try
+            Me.Top = 60
+            Me.Left = formwidth - 16
+        Catch ex As Exception
+        End Try
+    End Sub
+    Private Sub loadword()
+        Dim rknum As XNamespace = ""
+        Dim ti = rknum.GetName("ti")
+        Dim caozuo = rknum.GetName("caozuo")
+        Dim wordname = rknum.GetName("word")
+        Try
+
+            wordApp = CreateObject("word.Application", "")
+            With wordApp
+                .Visible = True
+                .WindowState = Microsoft.Office.Interop.Word.WdWindowState.wdWindowStateNormal
+                .Top = 1
+                .Left = 1
+                .Width = width2 * 7 / 9 * 3 / 4
+                .Height = height2 * 3 / 4
+            End With
+
+            filePath = appPath & "ti\" & stunum & "word.docx"
+            worddoc = wordApp.Documents.Open(filePath)
+            TextBox1.Text = xmlti.Elements(ti).Elements(caozuo).Elements(wordname).FirstOrDefault.Value
+            PictureBox1.Visible = True
+            SetPictureBoxImage(PictureBox1, System.IO.Path.Combine(Application.StartupPath, "ti", stunum & "wordbg.jpg"))
+
+        Catch ex As Exception
+        End Try
+    End Sub
+    Private Sub loadppt()
+        Dim rknum As XNamespace = ""
+        Dim ti = rknum.GetName("ti")
+        Dim caozuo = rknum.GetName("caozuo")
+        Dim pptname = rknum.GetName("ppt")
+        Try
+
+            pptApp = CreateObject("powerpoint.Application", "")
+            With pptApp
+                .Visible = Microsoft.Office.Core.MsoTriState.msoTrue
+                .WindowState = Microsoft.Office.Interop.PowerPoint.PpWindowState.ppWindowNormal
+                .Top = 1
+                .Left = 1
+                .Width = width2 * 7 / 9 * 3 / 4
+                .Height = height2 * 3 / 4
+            End With
+
+            filePath = appPath & "ti\" & stunum & "ppt.pptx"
+            pptpre = pptApp.Presentations.Open(filePath)
+            TextBox1.Text = xmlti.Elements(ti).Elements(caozuo).Elements(pptname).FirstOrDefault.Value
+
+        Catch ex As Exception
+        End Try
+    End Sub
     Private Sub loadexcel()
         ' The empty namespace lets these names match unprefixed elements in xmlti.
         Dim rknum As XNamespace = ""
@@ -208,7 +270,7 @@ Partial Public Class 考试界面
             ExcelApp = CreateObject("excel.Application", "")
             With ExcelApp
                 .Visible = True
-                .WindowState = Excel.XlWindowState.xlNormal
+                .WindowState = Microsoft.Office.Interop.Excel.XlWindowState.xlNormal
                 .Top = 1
                 .Left = 1
                 ' On a 1920x1080 screen Excel gets 1120x780, inside the area left of this form.

@@ -8,6 +8,10 @@ Imports <xmlns:r="http://schemas.openxmlformats.org/officeDocument/2006/relation
 Partial Public Class 考试界面
     Inherits System.Windows.Forms.Form
 
+    ' yueword runs On Error Resume Next, so its queries may not capture a local or Me: the
+    ' values that they use are kept here, and set where they were declared.
+    Private Shared gzentth, head, prestyle, prestyle2, prehdrstyle As String
+    Private Shared prefer, nowfer, prerela, nowrela, prefer2, nowfer2, prerela2, nowrela2, prehdr, nowhdr, prehdrrela, nowhdrrela, gzhen, gztol, prehdrrela2, nowhdrrela2 As XElement
     ''' <summary>
     ''' Scores the Word exercise by comparing the student's open document with the key in ti\ plus
     ''' stunum plus WORD4.xxx. It sums the fen of each matching check and stores the capped total in
@@ -24,7 +28,7 @@ Partial Public Class 考试界面
         Dim xmlo As XDocument = XDocument.Load(appPath & "ti\" & stunum & "WORD4.xxx")
         Dim partw = xmlo.<pkg:package>.<pkg:part>
 
-        worddoc.SaveAs(FileName:=appPath & "word1.xml", FileFormat:=Word.WdSaveFormat.wdFormatFlatXML)
+        worddoc.SaveAs(FileName:=appPath & "word1.xml", FileFormat:=Microsoft.Office.Interop.Word.WdSaveFormat.wdFormatFlatXML)
         ' The file must be written by SaveAs and the document closed before it is loaded below.
         ' worddoc cannot be used after this point.
         worddoc.Close()
@@ -76,7 +80,7 @@ Partial Public Class 考试界面
                 bame = bame + CSng(xmlo.<pkg:package>.<sc>.<sc>.FirstOrDefault.@fen)
             End If
         End If
-        Dim gzentth As String = xmlo.<pkg:package>.<th>.<th>.<neirong>.FirstOrDefault.Value
+        gzentth = xmlo.<pkg:package>.<th>.<th>.<neirong>.FirstOrDefault.Value
         Dim zongentb = CSng(xmlo.<pkg:package>.<th>.<th>.<geshu>.FirstOrDefault.Value)
         ' This is the points per replaced occurrence; fen 3 over geshu 6 gives 0.5 each.
         Dim danentb = CSng(xmlo.<pkg:package>.<th>.<th>.@fen) / zongentb
@@ -301,7 +305,7 @@ Partial Public Class 考试界面
             bame = bame + CSng(xmle.<w:pgSz>.@fen)
         End If
 
-        Dim head As String = ""
+        head = ""
         ' type2 picks which reference is checked: the first-page one, or otherwise the even-page
         ' one.
         If xmlo.<pkg:package>.<ymyj>.<ymyj>.<type2>.Value.Trim = "首页不同" Then
@@ -314,11 +318,11 @@ Partial Public Class 考试界面
         If xmlo.<pkg:package>.<ymyj>.<ymyj>.<leixing>.Value.Trim = "页脚" Then
             ' The footer is found by following the footerReference r:id into the Relationships
             ' part, then to the package part named "/word/" plus its Target.
-            Dim prefer = (From item In tore...<w:footerReference> Where item.@w:type = head).FirstOrDefault
-            Dim nowfer = (From item In xmle...<w:footerReference> Where item.@w:type = head).FirstOrDefault
+            prefer = (From item In tore...<w:footerReference> Where item.@w:type = head).FirstOrDefault
+            nowfer = (From item In xmle...<w:footerReference> Where item.@w:type = head).FirstOrDefault
             If prefer IsNot Nothing Then
-                Dim prerela = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where prefer.@r:id = item.@Id).FirstOrDefault
-                Dim nowrela = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowfer.@r:id = item.@Id).FirstOrDefault
+                prerela = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where prefer.@r:id = item.@Id).FirstOrDefault
+                nowrela = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowfer.@r:id = item.@Id).FirstOrDefault
                 Dim prepart = (From item In xmldoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prerela.@Target).FirstOrDefault
                 Dim nowpart = (From item In xmlo.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowrela.@Target).FirstOrDefault
                 If prepart.<pkg:xmlData>.<w:ftr>.Count > 0 Then
@@ -413,11 +417,11 @@ Partial Public Class 考试界面
             End If
             ' This second footer pass follows the same reference and adds to the first, so one
             ' footer can score in both passes.
-            Dim prefer2 = (From item In tore...<w:footerReference> Where item.@w:type = head).FirstOrDefault
-            Dim nowfer2 = (From item In xmle...<w:footerReference> Where item.@w:type = head).FirstOrDefault
+            prefer2 = (From item In tore...<w:footerReference> Where item.@w:type = head).FirstOrDefault
+            nowfer2 = (From item In xmle...<w:footerReference> Where item.@w:type = head).FirstOrDefault
             If prefer2 IsNot Nothing Then
-                Dim prerela2 = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where prefer2.@r:id = item.@Id).FirstOrDefault
-                Dim nowrela2 = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowfer2.@r:id = item.@Id).FirstOrDefault
+                prerela2 = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where prefer2.@r:id = item.@Id).FirstOrDefault
+                nowrela2 = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowfer2.@r:id = item.@Id).FirstOrDefault
                 Dim prepart2 = (From item In xmldoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prerela2.@Target).FirstOrDefault
                 Dim nowpart2 = (From item In xmlo.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowrela2.@Target).FirstOrDefault
                 If prepart2.<pkg:xmlData>.<w:ftr>.Count > 0 Then
@@ -446,7 +450,7 @@ Partial Public Class 考试界面
                                 ' With no direct jc, the student alignment is inherited from its
                                 ' paragraph style, looked up in the student's styles part.
                                 If prepart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:jc>.Count = 0 Then
-                                    Dim prestyle As String = prepart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
+                                    prestyle = prepart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
                                     Dim prestyledef = (From item In xmldoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = prestyle).FirstOrDefault
                                     prealign2 = prestyledef.<w:pPr>.<w:jc>.@w:val
                                 Else
@@ -471,7 +475,7 @@ Partial Public Class 考试界面
                             Dim alignfound As Boolean = True
                             If prepart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count = 0 Then
                                 If prepart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:pStyle>.Count > 0 Then
-                                    Dim prestyle2 As String = prepart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
+                                    prestyle2 = prepart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
                                     Dim prestyledef2 = (From item In xmldoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = prestyle2).FirstOrDefault
                                     prealign2 = prestyledef2.<w:pPr>.<w:jc>.@w:val
                                 Else
@@ -514,11 +518,11 @@ Partial Public Class 考试界面
                 End If
             End If
         Else
-            Dim prehdr = (From item In tore...<w:headerReference> Where item.@w:type = head).FirstOrDefault
-            Dim nowhdr = (From item In xmle...<w:headerReference> Where item.@w:type = head).FirstOrDefault
+            prehdr = (From item In tore...<w:headerReference> Where item.@w:type = head).FirstOrDefault
+            nowhdr = (From item In xmle...<w:headerReference> Where item.@w:type = head).FirstOrDefault
             If prehdr IsNot Nothing Then
-                Dim prehdrrela = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where prehdr.@r:id = item.@Id).FirstOrDefault
-                Dim nowhdrrela = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowhdr.@r:id = item.@Id).FirstOrDefault
+                prehdrrela = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where prehdr.@r:id = item.@Id).FirstOrDefault
+                nowhdrrela = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowhdr.@r:id = item.@Id).FirstOrDefault
                 Dim prehdrpart = (From item In xmldoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prehdrrela.@Target).FirstOrDefault
                 Dim nowhdrpart = (From item In xmlo.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowhdrrela.@Target).FirstOrDefault
                 If prehdrpart.<pkg:xmlData>.<w:hdr>.Count > 0 Then
@@ -593,11 +597,11 @@ Partial Public Class 考试界面
 
         ' This runs for footer tasks too. It scores only when both documents have a header of the
         ' selected type.
-        Dim gzhen = (From item In tore...<w:headerReference> Where item.@w:type = head).FirstOrDefault
-        Dim gztol = (From item In xmle...<w:headerReference> Where item.@w:type = head).FirstOrDefault
+        gzhen = (From item In tore...<w:headerReference> Where item.@w:type = head).FirstOrDefault
+        gztol = (From item In xmle...<w:headerReference> Where item.@w:type = head).FirstOrDefault
         If gzhen IsNot Nothing And gztol IsNot Nothing Then
-            Dim prehdrrela2 = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where gzhen.@r:id = item.@Id).FirstOrDefault
-            Dim nowhdrrela2 = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where gztol.@r:id = item.@Id).FirstOrDefault
+            prehdrrela2 = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where gzhen.@r:id = item.@Id).FirstOrDefault
+            nowhdrrela2 = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where gztol.@r:id = item.@Id).FirstOrDefault
             Dim prehdrpart2 = (From item In xmldoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prehdrrela2.@Target).FirstOrDefault
             Dim nowhdrpart2 = (From item In xmlo.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowhdrrela2.@Target).FirstOrDefault
             If prehdrpart2.<pkg:xmlData>.<w:hdr>.Count > 0 Then
@@ -616,7 +620,7 @@ Partial Public Class 考试界面
                     If prehdrp2.<w:pPr>.Count > 0 Then
                         ' With no direct jc, the student alignment comes from its paragraph style.
                         If prehdrp2.<w:pPr>.<w:jc>.Count = 0 Then
-                            Dim prehdrstyle As String = prehdrp2.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
+                            prehdrstyle = prehdrp2.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
                             Dim prehdrstyledef = (From item In xmldoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = prehdrstyle).FirstOrDefault
                             prehdralign3 = prehdrstyledef.<w:pPr>.<w:jc>.@w:val
                         Else

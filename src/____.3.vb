@@ -5,6 +5,9 @@ Imports <xmlns:x="urn:schemas-microsoft-com:office:excel">
 Partial Public Class 考试界面
     Inherits System.Windows.Forms.Form
 
+    ' yueexcel runs On Error Resume Next, so its queries may not capture a local or Me: the
+    ' values that they use are kept here, and set where they were declared.
+    Private Shared styleid, x2styleid1, stylename, stylevalue, array, value1st, aa, v11 As String
     '---------------------- 自定义路径 --------------------------
     Private Sub yueexcel()
         ' Any failing step, such as a missing chart, key file or style, is skipped silently, so
@@ -18,7 +21,7 @@ Partial Public Class 考试界面
         ProgressBar1.Value = 10
         Dim f As Integer = excelwkb.Worksheets.Count
         For i = 1 To f
-            Dim xlSheet As Excel.Worksheet = CType(excelwkb.Worksheets.Item(i), Excel.Worksheet)
+            Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet = CType(excelwkb.Worksheets.Item(i), Microsoft.Office.Interop.Excel.Worksheet)
             Dim rowlater As Integer = xlSheet.UsedRange.Rows.Count
             If rowlater > 200 Then
                 ' Trims sheets whose used range exceeds 200 rows so the saved XML stays small;
@@ -52,13 +55,13 @@ Partial Public Class 考试界面
         cate = agrs(1) & ":" & agrs(2)
         i2 = Nothing
         ProgressBar1.Value = 15
-        excelwkb.SaveAs(appPath & "workbook1.xml", Excel.XlFileFormat.xlXMLSpreadsheet)
+        excelwkb.SaveAs(appPath & "workbook1.xml", Microsoft.Office.Interop.Excel.XlFileFormat.xlXMLSpreadsheet)
         excelwkb.Close(False)
         ' The workbook is saved, reopened and saved again. Only workbook11.xml is graded, and
         ' workbook1.xml is just a step in between.
         excelwkb = ExcelApp.Workbooks.Open(appPath & "workbook1.xml")
         ProgressBar1.Value = 20
-        excelwkb.SaveAs(appPath & "workbook11.xml", Excel.XlFileFormat.xlXMLSpreadsheet)
+        excelwkb.SaveAs(appPath & "workbook11.xml", Microsoft.Office.Interop.Excel.XlFileFormat.xlXMLSpreadsheet)
         excelwkb.Close(False)
         ProgressBar1.Value = 25
         Dim xdoc11 As XDocument = XDocument.Load(appPath & "workbook11.xml")
@@ -131,18 +134,18 @@ Partial Public Class 考试界面
                             If rr(jj).Value = rr11(jj).Value Then
                                 totalfen = totalfen + CSng(rr11(jj).Parent.@ss:fen)
                             End If
-                            Dim styleid As String = rr(jj).Parent.<ss:StyleID>.Value
+                            styleid = rr(jj).Parent.<ss:StyleID>.Value
                             ' Style points are given only when the ID compares as 1 against
                             ' "Default". A missing StyleID compares lower and gets none.
                             If String.Compare(styleid, "Default") = 1 Then
-                                Dim x2styleid1 = rr11(jj).Parent.<ss:StyleID>.Value
+                                x2styleid1 = rr11(jj).Parent.<ss:StyleID>.Value
                                 Dim jsone As XElement = xdoc3...<ss:Style>.Where(Function(xss) xss.@ss:ID = x2styleid1).Select(Function(xa) xa).FirstOrDefault
                                 Dim jsonecount As Integer = jsone.Elements.Elements.Count
                                 Dim jsoneitems As IEnumerable(Of XElement) = jsone.Elements.Elements
                                 Dim jstwo As XElement = xdoc11...<ss:Style>.Where(Function(xss) xss.@ss:ID = styleid).Select(Function(xa) xa).FirstOrDefault
                                 For n = 0 To jsonecount - 1
-                                    Dim stylename As String = jsoneitems(n).Name.ToString
-                                    Dim stylevalue As String = jsoneitems(n).Value
+                                    stylename = jsoneitems(n).Name.ToString
+                                    stylevalue = jsoneitems(n).Value
                                     ' Every key style property that has the same name and value in
                                     ' the student's style adds its own fen.
                                     Dim same As IEnumerable(Of XElement) = jstwo.Elements.Elements.Where(Function(a) a.Name.ToString = stylename And a.Value = stylevalue).Select(Function(a) a)
@@ -163,8 +166,7 @@ Partial Public Class 考试界面
         Dim xx4 As IEnumerable(Of XElement) = xx2(0).<ss:chartSpace>.<ss:chart>
         If xx4.Count > 0 Then
             For i = 0 To xx4.Count - 1
-                Dim array As String = xx4(i).Name.ToString
-                Dim value1st As String
+                array = xx4(i).Name.ToString
                 If xx4(i).@value Is Nothing Then
                     value1st = ""
                 Else
@@ -181,7 +183,7 @@ Partial Public Class 考试界面
         If ii = 1 Then
             Dim xx3 As IEnumerable(Of XElement) = xx2(1)...<x:AutoFilterColumn>.Elements
             If xx3.Count > 0 Then
-                Dim aa As String = xx3(0).Name.ToString
+                aa = xx3(0).Name.ToString
                 Dim v1 As IEnumerable(Of XElement) = xx(1)...<x:AutoFilterColumn>.Elements.Where(Function(a) a.Name.ToString = aa).Select(Function(b) b)
                 ' The first filter criterion needs both operator and value to match. The attribute
                 ' is read from the first matching element.
@@ -189,7 +191,7 @@ Partial Public Class 考试界面
                     totalqian = totalqian + CSng(xx3(0).@ss:fen)
                 End If
                 aa = xx3(1).Name.ToString
-                Dim v11 As String = xx3(1).Value
+                v11 = xx3(1).Value
                 v1 = xx(1)...<x:AutoFilterColumn>.Elements.Where(Function(a) a.Name.ToString = aa And a.Value = v11).Select(Function(b) b)
                 If v1.Count > 0 Then
                     totalqian = totalqian + CSng(xx3(1).@ss:fen)

@@ -13,6 +13,9 @@ Partial Public Class 考试界面
     Inherits System.Windows.Forms.Form
 
 
+    ' yueppt runs On Error Resume Next, so its queries may not capture a local or Me: the
+    ' values that they use are kept here, and set where they were declared.
+    Private Shared bug11, bugnum1 As Integer
     Private Sub yueppt()
         ' Any statement that throws (a missing part, an absent attribute, a failed conversion) is
         ' skipped and marking carries on, so one broken check does not stop the rest from being
@@ -41,7 +44,7 @@ Partial Public Class 考试界面
         'ppt基本要求，图片
         '*****************************************************************************
 
-        For bug11 As Integer = 1 To 3
+        For bug11 = 1 To 3
             ' Only the images image11, image12 and image13 are checked.
             Dim xml1 = (From xx In part1 _
                                                Where xx.@pkg:name = "/ppt/media/image1" & bug11 & ".jpeg"
@@ -64,7 +67,7 @@ Partial Public Class 考试界面
 
         ' Only slides 1 to 3 are marked. A slide missing from the student's file earns nothing,
         ' including its animation and transition marks.
-        For bugnum1 As Integer = 1 To 3
+        For bugnum1 = 1 To 3
             Dim xml1 = (From xx In part2 _
                                                Where xx.@pkg:name = "/ppt/slides/slide" & bugnum1 & ".xml"
                        Select xx).FirstOrDefault

@@ -280,7 +280,7 @@ Public Class 提交试卷
 
                 ' The search is recursive, and only names that begin with the student number are
                 ' packed.
-                Dim files As IEnumerable(Of String) = System.IO.Directory.EnumerateFiles(folderName, compressedFileName & "*", SearchOption.AllDirectories)
+                Dim files As IEnumerable(Of String) = System.IO.Directory.EnumerateFiles(folderName, compressedFileName & "*", System.IO.SearchOption.AllDirectories)
 
                 For Each File In files
 

@@ -279,6 +279,9 @@ Public Class excel
         End Try
 
     End Sub
+    ' yueexcel runs On Error Resume Next, so its queries may not capture a local or Me: the
+    ' values that they use are kept here, and set where they were declared.
+    Private Shared stylename, styid, elename, elevalue, chartname, chartvalue, fname, fvalue As String
     ''' <summary>
     ''' On Error Resume Next means a failing step is skipped and grading continues with the points
     ''' gathered so far.
@@ -392,20 +395,20 @@ Public Class excel
                             If wi(s4).Value = td(s4).Value Then
                                 tfen = tfen + CSng(td(s4).Parent.@ss:fen)
                             End If
-                            Dim stylename As String = wi(s4).Parent.<ss:StyleID>.Value
+                            stylename = wi(s4).Parent.<ss:StyleID>.Value
                             ' String.Compare returns 1 only when stylename sorts after "Default".
                             ' A cell without a StyleID gives Nothing, compares as -1, and has its
                             ' style skipped.
                             If String.Compare(stylename, "Default") = 1 Then
-                                Dim styid As String = td(s4).Parent.<ss:StyleID>.Value
+                                styid = td(s4).Parent.<ss:StyleID>.Value
                                 Dim y1 As XElement = (From stylenode In doctxml...<ss:Style> Where stylenode.<ss:ID>.Value = styid Select stylenode).FirstOrDefault
                                 Dim i7 As Integer = y1.Elements.Elements.Count
                                 Dim y1fen = y1.Elements.Elements
                                 Dim styel As XElement = (From stylenode In stuxml...<ss:Style> Where stylenode.<ss:ID>.Value = stylename Select stylenode).FirstOrDefault
                                 Dim resu As System.Collections.Generic.IEnumerable(Of System.Xml.Linq.XElement) = Nothing
                                 For s7 = 0 To i7 - 1
-                                    Dim elename As String = y1fen(s7).Name.ToString
-                                    Dim elevalue As String = y1fen(s7).Value
+                                    elename = y1fen(s7).Name.ToString
+                                    elevalue = y1fen(s7).Value
                                     ' Each property in the key's style earns its fen when the
                                     ' student's style has a property with the same name and value.
                                     resu = From stylefen In styel.Elements.Elements Where stylefen.Name.ToString = elename And stylefen.Value = elevalue Select stylefen
@@ -425,14 +428,13 @@ Public Class excel
         Dim ele = nodes(0).<ss:chartSpace>.<ss:chart>.Elements
         If ele.Count > 0 Then
             For s1 = 0 To ele.Count - 1
-                Dim chartname As String = ele(s1).Name.ToString
-                Dim chartvalue As String
+                chartname = ele(s1).Name.ToString
                 If ele(s1).@value Is Nothing Then
                     chartvalue = ""
                 Else
                     chartvalue = ele(s1).@value
                 End If
-                Dim ele9 As XElement = (From cnname In stuxmlwallsheet(0).<ss:chartSpace>.<ss:chart>.Elements Where cnname.Name.ToString = ss + chartname And cnname.@value = chartvalue Select cnname).FirstOrDefault
+                Dim ele9 As XElement = (From cnname In stuxmlwallsheet(0).<ss:chartSpace>.<ss:chart>.Elements Where cnname.Name.ToString = chartname And cnname.@value = chartvalue Select cnname).FirstOrDefault
                 If ele9 IsNot Nothing Then ti = ti + CSng(ele(s1).@fen)
             Next
         End If
@@ -441,13 +443,13 @@ Public Class excel
         If endstetp = 1 Then
             Dim afe = nodes(1)...<x:AutoFilterColumn>.Elements
             If afe.Count > 0 Then
-                Dim fname As String = afe(0).Name.ToString
+                fname = afe(0).Name.ToString
                 Dim ele111 = From afname In stuxmlwallsheet(1)...<x:AutoFilterColumn>.Elements Where afname.Name.ToString = fname Select afname
                 If ele111.@x:Operator = afe(0).@x:Operator And ele111.@x:Value = afe(0).@x:Value Then
                     ti = ti + CSng(afe(0).@ss:fen)
                 End If
                 fname = afe(1).Name.ToString
-                Dim fvalue As String = afe(1).Value
+                fvalue = afe(1).Value
                 ele111 = From afname In stuxmlwallsheet(1)...<x:AutoFilterColumn>.Elements Where afname.Name.ToString = fname And afname.Value = fvalue Select afname
                 If ele111.Count > 0 Then
                     ti = ti + CSng(afe(1).@ss:fen)

@@ -213,6 +213,26 @@ Public Class ppt
     End Sub
 
 
+    Private Sub loadppt()
+        Try
+            pptApp = CreateObject("powerpoint.Application")
+            With pptApp
+                .Visible = Microsoft.Office.Core.MsoTriState.msoTrue
+                .WindowState = Microsoft.Office.Interop.PowerPoint.PpWindowState.ppWindowNormal
+                .Top = 1
+                .Left = 1
+                ' PowerPoint fills the area left of this form, as Excel does.
+                .Width = width2 * 7 / 9 * 3 / 4
+                .Height = height2 * 3 / 4
+            End With
+            filePath = appPath & "ti\" & stunum & "ppt.pptx"
+            pptpre = pptApp.Presentations.Open(filePath)
+            TextBox1.Text = xmlti.<ti>.<caozuo>.<ppt>.FirstOrDefault.Value
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
     Private Sub exitppt()
         Try
 
@@ -239,6 +259,9 @@ Public Class ppt
     End Sub
 
 
+    ' yueppt runs On Error Resume Next, so its queries may not capture a local or Me: the
+    ' values that they use are kept here, and set where they were declared.
+    Private Shared bianhao As String
     Private Sub yueppt()
         ' Any failing statement is skipped and grading carries on with the next one, so a missing
         ' node or attribute does not stop scoring.
@@ -262,7 +285,7 @@ Public Class ppt
         ' Only slides 1 to 3 are graded. A slide scores when its first relationship Target matches
         ' the key's. The points come from the fen attribute of the key's last relationship.
         For jishu = 1 To 3
-            Dim bianhao As String = jishu
+            bianhao = jishu
             Dim slidert = From slidenode In tis Where slidenode.@pkg:name = "/ppt/slides/_rels/slide" & bianhao & ".xml.rels" Select slidenode
             Dim slidert2 = From slidenode In slides Where slidenode.@pkg:name = "/ppt/slides/_rels/slide" & bianhao & ".xml.rels" Select slidenode
             If slidert2.Count > 0 Then
@@ -276,7 +299,7 @@ Public Class ppt
 
         '幻灯片
         For huandengpian = 1 To 3
-            Dim bianhao As String = huandengpian
+            bianhao = huandengpian
             Dim slidenode = (From teststep In slides Where teststep.@pkg:name = "/ppt/slides/slide" & bianhao & ".xml" Select teststep).FirstOrDefault
             If slidenode IsNot Nothing Then
                 Dim pn = (From teststep In tis Where teststep.@pkg:name = "/ppt/slides/slide" & bianhao & ".xml" Select teststep).FirstOrDefault

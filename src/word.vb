@@ -161,6 +161,63 @@ Public Class word
 
     End Sub
 
+    ''' <summary>
+    ''' Save first. If Word is gone the save throws, so the document is reopened. Grading in
+    ''' Finally then always has a document to read, and pz is saved last with the score.
+    ''' </summary>
+    Private Sub word_close(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            Button1.Enabled = False
+            Dim doc As Microsoft.Office.Interop.Word.Document
+            doc = wordApp.Documents(1)
+            doc.Save()
+            doc = Nothing
+        Catch ex As Exception
+            loadword()
+            testnum = 2
+        Finally
+            yueword()
+            exitword()
+            Dim path2 As String = appPath + "ti\" + stunum2 + "peizhi.xxx"
+            pz.Save(path2)
+        End Try
+    End Sub
+
+    Private Sub loadword()
+        Try
+            wordApp = CreateObject("word.Application")
+            With wordApp
+                .Visible = True
+                .WindowState = Microsoft.Office.Interop.Word.WdWindowState.wdWindowStateNormal
+                .Top = 1
+                .Left = 1
+                ' Word fills the area left of this form, as Excel does.
+                .Width = width2 * 7 / 9 * 3 / 4
+                .Height = height2 * 3 / 4
+            End With
+            filePath = appPath + "ti\" + stunum + "word.docx"
+            worddoc = wordApp.Documents.Open(filePath)
+            TextBox1.Text = xmlti.<ti>.<caozuo>.<word>.FirstOrDefault.Value
+            Me.PictureBox1.Visible = True
+            SetPictureBoxImage(PictureBox1, System.IO.Path.Combine(Application.StartupPath, "ti", stunum + "wordbg.jpg"))
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' If Documents(1) cannot be read, Word is started and the document reopened.
+    ''' </summary>
+    Private Sub Button2_Click_1(sender As Object, e As EventArgs)
+        Try
+            Dim doc As Microsoft.Office.Interop.Word.Document
+            doc = wordApp.Documents(1)
+            doc = Nothing
+        Catch ex As Exception
+            loadword()
+        End Try
+    End Sub
+
     Private Sub exitword()
         Try
             ' After Quit, every WINWORD process on the machine is killed, including ones this form
@@ -208,6 +265,10 @@ Public Class word
         End Try
     End Sub
 
+    ' yueword runs On Error Resume Next, so its queries may not capture a local or Me: the
+    ' values that they use are kept here, and set where they were declared.
+    Private Shared thText, pageType, footerStyleId, footerStyleId2, headerStyleId As String
+    Private Shared stuFooterRef, keyFooterRef, stuFooterRel, keyFooterRel, stuFooterRef2, keyFooterRef2, stuFooterRel2, keyFooterRel2, stuHeaderRef, keyHeaderRef, stuHeaderRel, keyHeaderRel, stuDefaultHeader, keyDefaultHeader, stuHeaderRel2, keyHeaderRel2 As XElement
     Private Sub yueword()
         ' Any failing statement here is skipped and grading continues with the next one. Points
         ' already added are kept, and later checks still run. Nothing thrown here reaches the
@@ -261,7 +322,7 @@ Public Class word
         End If
 
         '替换
-        Dim thText As String = keyDoc.<pkg:package>.<th>.<th>.<neirong>.FirstOrDefault.Value
+        thText = keyDoc.<pkg:package>.<th>.<th>.<neirong>.FirstOrDefault.Value
         Dim thCount As Single = CSng(keyDoc.<pkg:package>.<th>.<th>.<geshu>.FirstOrDefault.Value)
         ' Each matching run is worth one share of fen. Example: fen 3, geshu 3 gives 1 per run.
         ' Every match adds a share, so more matches than geshu add more than fen; only the final
@@ -478,7 +539,7 @@ Public Class word
         End If
 
         '页眉页脚
-        Dim pageType As String = ""
+        pageType = ""
         ' The type2 value "首页不同" selects the "first" header or footer reference; any other value
         ' selects "even". The "default" reference is graded separately below.
         If keyDoc.<pkg:package>.<ymyj>.<ymyj>.<type2>.Value.Trim() = "首页不同" Then
@@ -487,11 +548,11 @@ Public Class word
             pageType = "even"
         End If
         If keyDoc.<pkg:package>.<ymyj>.<ymyj>.<leixing>.Value.Trim() = "页脚" Then
-            Dim stuFooterRef = (From footernumber1 In stuBody...<w:footerReference> Where footernumber1.@w:type = pageType).FirstOrDefault
-            Dim keyFooterRef = (From footernumber2 In keyBody...<w:footerReference> Where footernumber2.@w:type = pageType).FirstOrDefault
+            stuFooterRef = (From footernumber1 In stuBody...<w:footerReference> Where footernumber1.@w:type = pageType).FirstOrDefault
+            keyFooterRef = (From footernumber2 In keyBody...<w:footerReference> Where footernumber2.@w:type = pageType).FirstOrDefault
             If stuFooterRef IsNot Nothing Then
-                Dim stuFooterRel = (From footertarget11 In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements Where stuFooterRef.@r:id = footertarget11.@Id).FirstOrDefault
-                Dim keyFooterRel = (From footertarget21 In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements Where keyFooterRef.@r:id = footertarget21.@Id).FirstOrDefault
+                stuFooterRel = (From footertarget11 In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements Where stuFooterRef.@r:id = footertarget11.@Id).FirstOrDefault
+                keyFooterRel = (From footertarget21 In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements Where keyFooterRef.@r:id = footertarget21.@Id).FirstOrDefault
                 ' The relationship target and the package part name are matched on their last 11
                 ' characters. Example: target "footer1.xml" matches part "/word/footer1.xml".
                 Dim stuFooterPart = (From w1part1 In stuDoc.<pkg:package>.<pkg:part> Where stuFooterRel.@Target.Substring(stuFooterRel.@Target.Length - 11) = w1part1.@pkg:name.Substring(w1part1.@pkg:name.Length - 11)).FirstOrDefault
@@ -586,11 +647,11 @@ Public Class word
             End If
             ' The default footer is graded on top of the first or even one, even when the key has
             ' none of this type.
-            Dim stuFooterRef2 = (From footernumber12 In stuBody...<w:footerReference> Where footernumber12.@w:type = "default").FirstOrDefault
-            Dim keyFooterRef2 = (From footernumber22 In keyBody...<w:footerReference> Where footernumber22.@w:type = "default").FirstOrDefault
+            stuFooterRef2 = (From footernumber12 In stuBody...<w:footerReference> Where footernumber12.@w:type = "default").FirstOrDefault
+            keyFooterRef2 = (From footernumber22 In keyBody...<w:footerReference> Where footernumber22.@w:type = "default").FirstOrDefault
             If stuFooterRef2 IsNot Nothing Then
-                Dim stuFooterRel2 = (From footertarget112 In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements Where stuFooterRef2.@r:id = footertarget112.@Id).FirstOrDefault
-                Dim keyFooterRel2 = (From footertarget212 In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements Where keyFooterRef2.@r:id = footertarget212.@Id).FirstOrDefault
+                stuFooterRel2 = (From footertarget112 In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements Where stuFooterRef2.@r:id = footertarget112.@Id).FirstOrDefault
+                keyFooterRel2 = (From footertarget212 In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements Where keyFooterRef2.@r:id = footertarget212.@Id).FirstOrDefault
                 Dim stuFooterPart2 = (From w1part12 In stuDoc.<pkg:package>.<pkg:part> Where stuFooterRel2.@Target.Substring(stuFooterRel2.@Target.Length - 11) = w1part12.@pkg:name.Substring(w1part12.@pkg:name.Length - 11)).FirstOrDefault
                 Dim keyFooterPart2 = (From w1part22a In keyDoc.<pkg:package>.<pkg:part> Where keyFooterRel2.@Target.Substring(keyFooterRel2.@Target.Length - 11) = w1part22a.@pkg:name.Substring(w1part22a.@pkg:name.Length - 11)).FirstOrDefault
                 If stuFooterPart2.<pkg:xmlData>.<w:ftr>.Count > 0 Then
@@ -615,7 +676,7 @@ Public Class word
                         If stuFooterPart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.Count > 0 Then
                             If stuFooterPart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.Count > 0 Then
                                 If stuFooterPart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:jc>.Count = 0 Then
-                                    Dim footerStyleId As String = stuFooterPart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
+                                    footerStyleId = stuFooterPart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
                                     Dim stuFooterStyle = (From pprjc In stuDoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where pprjc.@w:styleId = footerStyleId And pprjc.@w:type = "paragraph").FirstOrDefault
                                     ' When the student's paragraph has no direct w:jc, its
                                     ' alignment is read from its paragraph style in the styles
@@ -643,7 +704,7 @@ Public Class word
                         Else
                             If stuFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count = 0 Then
                                 If stuFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:pStyle>.Count > 0 Then
-                                    Dim footerStyleId2 As String = stuFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
+                                    footerStyleId2 = stuFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
                                     Dim stuFooterStyle2 = (From pprjc In stuDoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where pprjc.@w:styleId = footerStyleId2 And pprjc.@w:type = "paragraph").FirstOrDefault
                                     stuFooterFormat2 = stuFooterStyle2.<w:pPr>.<w:jc>.@w:val
                                     If keyFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count > 0 Then
@@ -687,11 +748,11 @@ Public Class word
                 End If
             End If
         Else
-            Dim stuHeaderRef = (From headernumber1 In stuBody...<w:headerReference> Where headernumber1.@w:type = pageType).FirstOrDefault
-            Dim keyHeaderRef = (From headernumber2 In keyBody...<w:headerReference> Where headernumber2.@w:type = pageType).FirstOrDefault
+            stuHeaderRef = (From headernumber1 In stuBody...<w:headerReference> Where headernumber1.@w:type = pageType).FirstOrDefault
+            keyHeaderRef = (From headernumber2 In keyBody...<w:headerReference> Where headernumber2.@w:type = pageType).FirstOrDefault
             If stuHeaderRef IsNot Nothing Then
-                Dim stuHeaderRel = (From headertarget11 In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements Where stuHeaderRef.@r:id = headertarget11.@Id).FirstOrDefault
-                Dim keyHeaderRel = (From headertarget21 In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements Where keyHeaderRef.@r:id = headertarget21.@Id).FirstOrDefault
+                stuHeaderRel = (From headertarget11 In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements Where stuHeaderRef.@r:id = headertarget11.@Id).FirstOrDefault
+                keyHeaderRel = (From headertarget21 In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements Where keyHeaderRef.@r:id = headertarget21.@Id).FirstOrDefault
                 Dim stuHeaderPart = (From w1part1 In stuDoc.<pkg:package>.<pkg:part> Where stuHeaderRel.@Target.Substring(stuHeaderRel.@Target.Length - 11) = w1part1.@pkg:name.Substring(w1part1.@pkg:name.Length - 11)).FirstOrDefault
                 Dim keyHeaderPart = (From w1part2 In keyDoc.<pkg:package>.<pkg:part> Where keyHeaderRel.@Target.Substring(keyHeaderRel.@Target.Length - 11) = w1part2.@pkg:name.Substring(w1part2.@pkg:name.Length - 11)).FirstOrDefault
                 If stuHeaderPart.<pkg:xmlData>.<w:hdr>.Count > 0 Then
@@ -769,13 +830,13 @@ Public Class word
         End If
 
         '默认页眉
-        Dim stuDefaultHeader = (From headernumber12 In stuBody...<w:headerReference> Where headernumber12.@w:type = "default").FirstOrDefault
-        Dim keyDefaultHeader = (From headernumber22 In keyBody...<w:headerReference> Where headernumber22.@w:type = "default").FirstOrDefault
+        stuDefaultHeader = (From headernumber12 In stuBody...<w:headerReference> Where headernumber12.@w:type = "default").FirstOrDefault
+        keyDefaultHeader = (From headernumber22 In keyBody...<w:headerReference> Where headernumber22.@w:type = "default").FirstOrDefault
         ' The default header is graded only when both files have one, whether ymyj asks for a
         ' header or a footer.
         If Not stuDefaultHeader Is Nothing And Not keyDefaultHeader Is Nothing Then
-            Dim stuHeaderRel2 = (From headertarget112 In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements Where stuDefaultHeader.@r:id = headertarget112.@Id).FirstOrDefault
-            Dim keyHeaderRel2 = (From headertarget212 In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements Where keyDefaultHeader.@r:id = headertarget212.@Id).FirstOrDefault
+            stuHeaderRel2 = (From headertarget112 In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements Where stuDefaultHeader.@r:id = headertarget112.@Id).FirstOrDefault
+            keyHeaderRel2 = (From headertarget212 In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements Where keyDefaultHeader.@r:id = headertarget212.@Id).FirstOrDefault
             Dim stuHeaderPart2 = (From w1part12 In stuDoc.<pkg:package>.<pkg:part> Where stuHeaderRel2.@Target.Substring(stuHeaderRel2.@Target.Length - 11) = w1part12.@pkg:name.Substring(w1part12.@pkg:name.Length - 11)).FirstOrDefault
             Dim keyHeaderPart2 = (From w1part22a In keyDoc.<pkg:package>.<pkg:part> Where keyHeaderRel2.@Target.Substring(keyHeaderRel2.@Target.Length - 11) = w1part22a.@pkg:name.Substring(w1part22a.@pkg:name.Length - 11)).FirstOrDefault
             If stuHeaderPart2.<pkg:xmlData>.<w:hdr>.Count > 0 Then
@@ -792,7 +853,7 @@ Public Class word
                 If keyDoc.<pkg:package>.<ymyj>.<ymyj>.<geshi>.Value.Trim() = "对齐格式" Then
                     If stuHeaderParas2.<w:pPr>.Count > 0 Then
                         If stuHeaderParas2.<w:pPr>.<w:jc>.Count = 0 Then
-                            Dim headerStyleId As String = stuHeaderParas2.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
+                            headerStyleId = stuHeaderParas2.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
                             Dim stuHeaderStyle = (From pprjc In stuDoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where pprjc.@w:styleId = headerStyleId And pprjc.@w:type = "paragraph").FirstOrDefault
                             stuHeaderFormat2 = stuHeaderStyle.<w:pPr>.<w:jc>.@w:val
                         Else
