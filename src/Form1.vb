@@ -471,6 +471,7 @@ Public Class 学生登录
             h = Int(tcount / 60)
             m = Int(tcount - h * 60)
             学生登录.txttime.Text = "0" & h & ":" & m
+            tcount -= 1
 
             ' The countdown ends at -1, not 0.
             If tcount = -1 Then

@@ -132,6 +132,7 @@ Partial Class panduanform
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.labTimu)
         Me.Name = "panduanform"
+        Me.ShowInTaskbar = False
         Me.Text = "判断题"
         Me.GroupBox1.ResumeLayout(False)
         Me.GroupBox1.PerformLayout()

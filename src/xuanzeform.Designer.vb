@@ -197,6 +197,7 @@ Partial Class xuanzeform
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.labTimu)
         Me.Name = "xuanzeform"
+        Me.ShowInTaskbar = False
         Me.Text = "选择题"
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.GroupBox1.ResumeLayout(False)
