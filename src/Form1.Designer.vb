@@ -222,6 +222,7 @@ Partial Class 学生登录
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "学生登录"
+        Me.ShowInTaskbar = False
         Me.Text = "学生登录"
         Me.ResumeLayout(False)
         Me.PerformLayout()

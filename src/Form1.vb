@@ -291,13 +291,13 @@ Public Class 学生登录
                         Else
                             MsgBox("考试试卷被破坏，重新抽题")
                             For Each fi In tidir.GetFiles(TextBox1.Text.Trim() & "*.*")
-                                My.Computer.FileSystem.DeleteFile(fi.FullName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                                My.Computer.FileSystem.DeleteFile(fi.FullName)
                             Next
                             chouti()
                         End If
                     Case vbNo
                         For Each fi In tidir.GetFiles(TextBox1.Text.Trim() & "*.*")
-                            My.Computer.FileSystem.DeleteFile(fi.FullName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                            My.Computer.FileSystem.DeleteFile(fi.FullName)
                         Next
                         chouti()
                 End Select
@@ -317,7 +317,7 @@ Public Class 学生登录
             kaoshixuzhishow()
             Dim di As New DirectoryInfo(appPath)
             For Each fi In di.GetFiles("*.xml")
-                My.Computer.FileSystem.DeleteFile(fi.FullName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(fi.FullName)
             Next
             Me.Text = "剩余时间"
             txttime.Visible = True
@@ -586,7 +586,7 @@ Public Class 学生登录
 
             ' Deletes every .xml file in the program folder before the section opens.
             For Each fi In di.GetFiles("*.xml")
-                My.Computer.FileSystem.DeleteFile(fi.FullName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(fi.FullName)
             Next
             If My.Application.OpenForms("xuanzeform") IsNot Nothing Then
                 xuanzeform.Close()
@@ -616,7 +616,7 @@ Public Class 学生登录
             Dim di As New DirectoryInfo(appPath)
             Dim zpath As String
             For Each fi In di.GetFiles("*.xml")
-                My.Computer.FileSystem.DeleteFile(fi.FullName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(fi.FullName)
             Next
             Button1.Enabled = True
             Button2.Enabled = True
@@ -677,7 +677,7 @@ Public Class 学生登录
         Try
             Dim di As New DirectoryInfo(appPath)
             For Each fi In di.GetFiles("*.xml")
-                My.Computer.FileSystem.DeleteFile(fi.FullName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(fi.FullName)
             Next
             If My.Application.OpenForms("xuanzeform") IsNot Nothing Then
                 xuanzeform.Close()
@@ -706,7 +706,7 @@ Public Class 学生登录
         Try
             Dim di As New DirectoryInfo(appPath)
             For Each fi In di.GetFiles("*.xml")
-                My.Computer.FileSystem.DeleteFile(fi.FullName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(fi.FullName)
             Next
             If My.Application.OpenForms("xuanzeform") IsNot Nothing Then
                 xuanzeform.Close()

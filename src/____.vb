@@ -75,7 +75,7 @@ Public Class 提交试卷
             ' GetFiles only searches the top folder, so xml files in subfolders such as ti\ are
             ' kept.
             For Each dra In diar2
-                My.Computer.FileSystem.DeleteFile(dra.FullName, UIOption.OnlyErrorDialogs, RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(dra.FullName)
             Next '删除目录下的所有xml文件
 
         Catch ex As Exception

@@ -481,7 +481,7 @@ Public Class excel
         Dim dra As IO.FileInfo
 
         For Each dra In diar1
-            My.Computer.FileSystem.DeleteFile(dra.FullName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            My.Computer.FileSystem.DeleteFile(dra.FullName)
         Next
     End Sub
 

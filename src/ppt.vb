@@ -466,7 +466,7 @@ Public Class ppt
         Dim dir As DirectoryInfo = New DirectoryInfo(Me.appPath)
         ' Deletes every .xml file in the application folder, not only ppt1.xml.
         For Each t In dir.GetFiles("*.xml")
-            My.Computer.FileSystem.DeleteFile(t.FullName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            My.Computer.FileSystem.DeleteFile(t.FullName)
         Next
     End Sub
 

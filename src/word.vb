@@ -917,7 +917,7 @@ Public Class word
         ' Every .xml file in the program folder is deleted for good, not only word1.xml. This runs
         ' last so the saved answer has already been read.
         For Each xmlFile As System.IO.FileInfo In dir.GetFiles("*.xml")
-            My.Computer.FileSystem.DeleteFile(xmlFile.FullName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            My.Computer.FileSystem.DeleteFile(xmlFile.FullName)
         Next
     End Sub
 
