@@ -255,7 +255,7 @@ Public Class 学生登录
             For Each fi In tidir.GetFiles(TextBox1.Text.Trim() & "*peizhi.xxx")
                 ' Drops the 10 characters of "peizhi.xxx" to keep the number+draw prefix, e.g.
                 ' "1001314peizhi.xxx" gives "1001314".
-                oldno = fi.ToString().Substring(0, fi.ToString().Length - 10)
+                oldno = fi.Name.Substring(0, fi.Name.Length - 10)
                 oldcount += 1
             Next
             Dim pzpath As String = appPath & "config\peizhi.xxx"

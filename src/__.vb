@@ -25,6 +25,7 @@ Class 公共
         ' This must be the same machine-store container that SetRsaInPC1 exported, or the private
         ' key will not match the public file.
         cspParam.KeyContainerName = "Key_Container_XmlRsa"
+        cspParam.KeyNumber = 1
         cspParam.Flags = CspProviderFlags.UseMachineKeyStore
 
         ' Create a new RSA key and save it in the container.  
