@@ -14,6 +14,14 @@ Public MustInherit Class ExamTest
     Protected Shared ReadOnly Keys As New Dictionary(Of String, String) From {{"word", "WORD4.xxx"}, {"excel", "EXCEL4.xxx"}, {"ppt", "PPT4.xxx"}}
     Private Const Hidden = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
 
+    ''' <summary>
+    ''' Opens the display on the test thread first: left to a timer that the finalizer disposes,
+    ''' Mono opens it on the finalizer thread, where it fails for the whole run.
+    ''' </summary>
+    Shared Sub New()
+        Dim screen = SystemInformation.PrimaryMonitorSize
+    End Sub
+
     Protected Sub New()
         Directory.CreateDirectory(Folder & "ti")
         For Each paper In Directory.GetFiles(Folder & "ti")
