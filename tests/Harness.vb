@@ -10,8 +10,6 @@ Public MustInherit Class ExamTest
     Implements IDisposable
 
     Protected Shared ReadOnly Folder As String = Application.StartupPath & "/"
-    Protected Shared ReadOnly Files As New Dictionary(Of String, String) From {{"word", "word.docx"}, {"excel", "excel.xlsx"}, {"ppt", "ppt.pptx"}}
-    Protected Shared ReadOnly Keys As New Dictionary(Of String, String) From {{"word", "WORD4.xxx"}, {"excel", "EXCEL4.xxx"}, {"ppt", "PPT4.xxx"}}
     Private Const Hidden = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
 
     ''' <summary>

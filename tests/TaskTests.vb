@@ -2,6 +2,9 @@
 Public Class TaskTests
     Inherits ExamTest
 
+    Private Shared ReadOnly Files As New Dictionary(Of String, String) From {{"word", "word.docx"}, {"excel", "excel.xlsx"}, {"ppt", "ppt.pptx"}}
+    Private Shared ReadOnly Keys As New Dictionary(Of String, String) From {{"word", "WORD4.xxx"}, {"excel", "EXCEL4.xxx"}, {"ppt", "PPT4.xxx"}}
+
     <Theory>
     <InlineData("word", 25)>
     <InlineData("excel", 20)>
