@@ -7,7 +7,7 @@ Public Class 考试界面2
     Dim appPath As String = "" '程序所在路径
     Dim xuanze As XDocument '选择题
     Dim tinum As Integer = 0 '标记题号
-    Dim tishu As Integer = 0 '总题数
+    Dim tishu As Integer = 20 '总题数
     Dim sum As Integer = 0 '对题的数量
     Dim stunum As String = "4"
     Delegate Sub logininfo() '传值代理
@@ -77,6 +77,7 @@ Public Class 考试界面2
             labTimu.Text = xuanze.Elements(xuanzes).Elements(xuanze2).Elements(timu)(tihao2(tinum)).Value
 
         Catch ex As Exception
+            MsgBox(ex.Message)
 
 
         End Try
@@ -136,6 +137,7 @@ Public Class 考试界面2
                 Button1.Enabled = False
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
 
 
         End Try
