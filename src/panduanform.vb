@@ -114,7 +114,7 @@ Public Class panduanform
             Dim dapath As String = appPath & "config\ti.accdb"
 
             ' The ACE 16.0 provider is tried first, then 12.0. If the second open also fails, the
-            ' outer Catch swallows the error and the grid stays empty.
+            ' outer Catch shows the error and the grid stays empty.
             Try '连接数据库文件
                 If odConnection Is Nothing Then
                     odConnection = New OleDbConnection(cnnStr + dapath + datapassword)
@@ -131,6 +131,7 @@ Public Class panduanform
 
 
             DataGridView1.DataSource = ReadDataFromDB(sql_select, odConnection)
+            odConnection.Close()
 
             RadioButton5.Checked = True
             Button1.Enabled = False
@@ -166,6 +167,7 @@ Public Class panduanform
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         End Try
 
@@ -260,6 +262,7 @@ Public Class panduanform
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         End Try
 

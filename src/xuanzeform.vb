@@ -109,7 +109,7 @@ Public Class xuanzeform
             Dim dbFile As String = appPath + "config\ti.accdb"
 
             ' Tries the ACE 16.0 provider first and falls back to 12.0. If the fallback also
-            ' fails, the outer Catch ends loading silently and no question is shown.
+            ' fails, the outer Catch shows the error and no question is shown.
             Try
 
                 If odConnection Is Nothing Then
@@ -129,6 +129,7 @@ Public Class xuanzeform
             End Try
 
             Me.DataGridView1.DataSource = ReadDataFromDB(sql_select, odConnection)
+            odConnection.Close()
             ' RadioButton5 is hidden but shares the group with A to D, so checking it clears any
             ' visible choice. Button1 then stays disabled until a visible option is clicked.
             Me.RadioButton5.Checked = True
@@ -185,6 +186,7 @@ Public Class xuanzeform
 
 
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         End Try
 
@@ -298,6 +300,7 @@ Public Class xuanzeform
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         End Try
 

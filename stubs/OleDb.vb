@@ -27,6 +27,10 @@ Namespace Global.System.Data.OleDb
                 Throw New IO.FileNotFoundException("数据库文件不存在", DataSource)
             End If
         End Sub
+
+        ''' <summary>Open holds nothing: each Fill reads the file anew.</summary>
+        Public Sub Close()
+        End Sub
     End Class
 
     Public Class OleDbDataAdapter
