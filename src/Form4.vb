@@ -139,6 +139,7 @@ Partial Public Class 考试界面
             Button1.Enabled = True
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -291,6 +292,7 @@ Partial Public Class 考试界面
             TextBox1.Text = xmlti.Elements(ti).Elements(caozuo).Elements(excelname).FirstOrDefault.Value
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub exitexcel()
