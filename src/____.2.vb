@@ -34,6 +34,8 @@ Partial Public Class 考试界面
         worddoc.Close()
 
         Dim xmldoc As XDocument = XDocument.Load(appPath & "word1.xml")
+        ' Without the student's saved document nothing can be marked, so the score stays as it was.
+        If xmldoc Is Nothing Then Exit Sub
         Dim part = xmldoc.<pkg:package>.<pkg:part>
         Dim bame As Single = 0
 
@@ -489,7 +491,9 @@ Partial Public Class 考试界面
                             If alignfound Then
                                 If nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count > 0 Then
                                     nowalign2 = nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
-                                    bame = bame + CSng(nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                    If nowalign2 = prealign2 And prealign2 <> "" Then
+                                        bame = bame + CSng(nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                    End If
                                 End If
                                 If nowalign2 = prealign2 And prealign2 <> "" Then
                                     bame = bame + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
@@ -609,7 +613,7 @@ Partial Public Class 考试界面
                 Dim nowhdrp2 = nowhdrpart2.<pkg:xmlData>.<w:hdr>.<w:p>
                 Dim prehdrt = prehdrp2.<w:r>.<w:t>
                 Dim nowhdrt = nowhdrp2.<w:r>.<w:t>
-                If nowhdrt.FirstOrDefault.Value = prehdrt.FirstOrDefault.Value And prehdrt.FirstOrDefault.Value <> "" Then
+                If nowhdrt.Value = prehdrt.Value And prehdrt.Value <> "" Then
                     ' Matching non-empty header text pays both the text fen and the ymyj fen.
                     bame = bame + CSng(nowhdrt.@fen)
                     bame = bame + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)

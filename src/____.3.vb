@@ -65,6 +65,8 @@ Partial Public Class 考试界面
         excelwkb.Close(False)
         ProgressBar1.Value = 25
         Dim xdoc11 As XDocument = XDocument.Load(appPath & "workbook11.xml")
+        ' Without the student's saved workbook nothing can be marked, so the score stays as it was.
+        If xdoc11 Is Nothing Then Exit Sub
         Dim sheetcount As Integer = xdoc11...<ss:Worksheet>.Count
         Dim xx As IEnumerable(Of XElement) = xdoc11...<ss:Worksheet>
         ProgressBar1.Value = 30
@@ -85,7 +87,7 @@ Partial Public Class 考试界面
         ''''''''''''''写入工作区图表
         Dim la As XElement = <ss:chartSpace>
                                  <ss:chart>
-                                     <ss:plotArea value=<%= mingzi %>/>
+                                     <ss:plotArea value=<%= leixing %>/>
                                      <ss:title value=<%= title %>/>
                                      <ss:AlternateContent value=<%= cate %>/>
                                  </ss:chart>
@@ -163,7 +165,7 @@ Partial Public Class 考试界面
             ProgressBar1.Value = 35 + 50 * (i + 1) / sheetcount
         Next
         ''''''''''''''''''图表题
-        Dim xx4 As IEnumerable(Of XElement) = xx2(0).<ss:chartSpace>.<ss:chart>
+        Dim xx4 As IEnumerable(Of XElement) = xx2(0).<ss:chartSpace>.<ss:chart>.Elements
         If xx4.Count > 0 Then
             For i = 0 To xx4.Count - 1
                 array = xx4(i).Name.ToString
@@ -173,7 +175,7 @@ Partial Public Class 考试界面
                     value1st = xx4(i).@value
                 End If
                 ' A key chart element whose value attribute is missing counts as "".
-                Dim atributes As XElement = xx(0).<ss:chartSpace>.<ss:chart>.Where(Function(a) a.Name.ToString = array And a.@value = value1st).Select(Function(a) a).FirstOrDefault
+                Dim atributes As XElement = xx(0).<ss:chartSpace>.<ss:chart>.Elements.Where(Function(a) a.Name.ToString = array And a.@value = value1st).Select(Function(a) a).FirstOrDefault
                 If atributes IsNot Nothing Then
                     totalqian = totalqian + CSng(xx4(i).@fen)
                 End If

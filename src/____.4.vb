@@ -7,6 +7,7 @@ Imports <xmlns:rel="http://schemas.openxmlformats.org/package/2006/relationships
 Imports <xmlns:p="http://schemas.openxmlformats.org/presentationml/2006/main">
 Imports <xmlns:a="http://schemas.openxmlformats.org/drawingml/2006/main">
 Imports <xmlns:mc="http://schemas.openxmlformats.org/markup-compatibility/2006">
+Imports <xmlns:p14="http://schemas.microsoft.com/office/powerpoint/2010/main">
 
 
 Partial Public Class 考试界面
@@ -36,6 +37,8 @@ Partial Public Class 考试界面
         pptpre.Close()
 
         Dim doc2 = XDocument.Load(appPath & "ppt1.xml")
+        ' Without the student's saved presentation nothing can be marked, so the score stays as it was.
+        If doc2 Is Nothing Then Exit Sub
         Dim part2 = doc2.<pkg:package>.<pkg:part>
 
         Dim fen1 As Single = 0
@@ -209,7 +212,7 @@ Partial Public Class 考试界面
                         If list5.Elements().Count > 0 Then
                             ' Only the duration and effect element name of the first transition
                             ' are compared.
-                            If list6.@p:dur = list5.@p:dur And list6.Elements().FirstOrDefault.Name.ToString = list5.Elements().FirstOrDefault.Name.ToString Then
+                            If list6.@p14:dur = list5.@p14:dur And list6.Elements().FirstOrDefault.Name.ToString = list5.Elements().FirstOrDefault.Name.ToString Then
                                 fen1 = list6.@fen
                                 zhun += fen1
 

@@ -19,6 +19,9 @@ Partial Public Class 考试界面
         ' proportions but stays at (0,0), leaving spare bitmap area blank.
         GetScaleZoomRect(img.Width, img.Height, Rectan.Width, Rectan.Height)
         g.DrawImage(img, Rectan)
+        img.Dispose()
+        g.Dispose()
+        If pb.Image IsNot Nothing Then pb.Image.Dispose()
         pb.Image = map
     End Sub
     Friend Function GetScaleZoomRect(nSrcWidth As Integer, nSrcHeight As Integer, ByRef nDstWidth As Integer, ByRef nDstHeight As Integer) As Object

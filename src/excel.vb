@@ -116,13 +116,15 @@ Public Class excel
             Book.Save()
             Book = Nothing
         Catch ex As Exception
+            closeallexcel()
             loadexcel()
             testnum = 3
         Finally
             yueexcel()
             exitexcel()
             Dim path2 As String = appPath + "ti\" + stunum2 + "peizhi.xxx"
-            pz.Save(path2)
+            ' pz is Nothing when Load could not read it; there is then no score to keep.
+            If pz IsNot Nothing Then pz.Save(path2)
         End Try
     End Sub
     Private Sub excel_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -167,7 +169,7 @@ Public Class excel
             loadexcel()
             Button1.Enabled = True
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -240,6 +242,7 @@ Public Class excel
             ' throws after the ones present, and the exception is swallowed.
             strArray = Split(xmlti.<ti>.<caozuo>.<excel>.FirstOrDefault.Value, "。")
             Dim s As Integer
+            TextBox1.Text = ""
             For s = 0 To 9
                 TextBox1.Text = TextBox1.Text + strArray(s) + vbNewLine
             Next
@@ -341,6 +344,8 @@ Public Class excel
         excelwkb.Close(False)
         ProgressBar1.Value = 25
         Dim stuxml As XDocument = XDocument.Load(appPath + "workbook11.xml")
+        ' Without the student's saved workbook nothing can be graded, so the score stays as it was.
+        If stuxml Is Nothing Then Exit Sub
         Dim stuxmlwall As Integer = stuxml.Descendants(ss + "Worksheet").Count
         Dim stuxmlwallsheet = stuxml.Descendants(ss + "Worksheet")
 
@@ -507,6 +512,7 @@ Public Class excel
                 Book = ExcelApp.Workbooks(1)
                 Book = Nothing
             Catch ex As Exception
+                closeallexcel()
                 loadexcel()
             End Try
 

@@ -4,6 +4,7 @@ Imports <xmlns:rel="http://schemas.openxmlformats.org/package/2006/relationships
 Imports <xmlns:p="http://schemas.openxmlformats.org/presentationml/2006/main">
 Imports <xmlns:a="http://schemas.openxmlformats.org/drawingml/2006/main">
 Imports <xmlns:mc="http://schemas.openxmlformats.org/markup-compatibility/2006">
+Imports <xmlns:p14="http://schemas.microsoft.com/office/powerpoint/2010/main">
 
 Public Class ppt
 
@@ -141,7 +142,7 @@ Public Class ppt
             Button1.Enabled = True
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -279,6 +280,8 @@ Public Class ppt
         pptpre.Close()
 
         Dim doc As XDocument = XDocument.Load(appPath & "ppt1.xml")
+        ' Without the student's saved presentation nothing can be graded, so the score stays as it was.
+        If doc Is Nothing Then Exit Sub
         Dim slides = doc.<pkg:package>.<pkg:part>
         Dim han As Single = 0
 
@@ -425,7 +428,7 @@ Public Class ppt
                 For fen1 = 0 To shuliang - 1
                     If guoduimg_r.Elements.Count > 0 Then
                         ' The duration and the effect element name must both match.
-                        If guoduimg_s.@dur = guoduimg_r.@dur And guoduimg_s.Elements.FirstOrDefault.Name.ToString = guoduimg_r.Elements.FirstOrDefault.Name.ToString Then
+                        If guoduimg_s.@p14:dur = guoduimg_r.@p14:dur And guoduimg_s.Elements.FirstOrDefault.Name.ToString = guoduimg_r.Elements.FirstOrDefault.Name.ToString Then
                             han = guoduimg_s.@fen
                             jieguo += han
                         End If

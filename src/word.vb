@@ -112,8 +112,8 @@ Public Class word
             Me.Invoke(d)
             '设置学号2
             stunum2 = stunum
-            ' Both files must exist. A failed load jumps to the empty Catch, and loadword is never
-            ' called.
+            ' Both files must exist. A failed load jumps to the Catch, which shows the error, and
+            ' loadword is never called.
             Dim pzstr = appPath + "ti\" + stunum2 + "peizhi.xxx"
             pz = XDocument.Load(pzstr)
 
@@ -130,7 +130,7 @@ Public Class word
             loadword()
             Me.Button1.Enabled = True
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -179,7 +179,8 @@ Public Class word
             yueword()
             exitword()
             Dim path2 As String = appPath + "ti\" + stunum2 + "peizhi.xxx"
-            pz.Save(path2)
+            ' pz is Nothing when Load could not read it; there is then no score to keep.
+            If pz IsNot Nothing Then pz.Save(path2)
         End Try
     End Sub
 
@@ -281,6 +282,8 @@ Public Class word
         worddoc.SaveAs(appPath + "word1.xml", 19)
         worddoc.Close()
         Dim stuDoc As XDocument = XDocument.Load(appPath + "word1.xml")
+        ' Without the student's saved document nothing can be graded, so the score stays as it was.
+        If stuDoc Is Nothing Then Exit Sub
         Dim stuParts = stuDoc.<pkg:package>.<pkg:part>
         Dim score As Single = 0
         Dim keyBody = keyParts.<pkg:xmlData>.<w:document>.<w:body>.Elements
@@ -709,7 +712,9 @@ Public Class word
                                     stuFooterFormat2 = stuFooterStyle2.<w:pPr>.<w:jc>.@w:val
                                     If keyFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count > 0 Then
                                         keyFooterFormat2 = keyFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
-                                        score += CSng(keyFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                        If keyFooterFormat2 = stuFooterFormat2 And Not stuFooterFormat2 = "" Then
+                                            score += CSng(keyFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                        End If
                                     End If
                                     If keyFooterFormat2 = stuFooterFormat2 And Not stuFooterFormat2 = "" Then
                                         score += CSng(keyDoc.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
@@ -719,7 +724,9 @@ Public Class word
                                 stuFooterFormat2 = stuFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                                 If keyFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count > 0 Then
                                     keyFooterFormat2 = keyFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
-                                    score += CSng(keyFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                    If keyFooterFormat2 = stuFooterFormat2 And Not stuFooterFormat2 = "" Then
+                                        score += CSng(keyFooterPart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                    End If
                                 End If
                                 If keyFooterFormat2 = stuFooterFormat2 And Not stuFooterFormat2 = "" Then
                                     score += CSng(keyDoc.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
@@ -767,11 +774,11 @@ Public Class word
                         End If
                     End If
                     Dim keyHeaderInstr As String = ""
-                    If keyHeaderParas.<w:r>.<w:instrtext>.Count > 0 Then
+                    If keyHeaderParas.<w:r>.<w:instrText>.Count > 0 Then
                         keyHeaderInstr = keyHeaderParas.<w:r>.<w:instrText>.FirstOrDefault.Value
                         If stuHeaderParas.<w:r>.<w:instrText>.Count > 0 Then
                             Dim stuHeaderInstr As String = ""
-                            If stuHeaderParas.<w:r>.<w:instrtext>.Count > 0 Then
+                            If stuHeaderParas.<w:r>.<w:instrText>.Count > 0 Then
                                 stuHeaderInstr = stuHeaderParas.<w:r>.<w:instrText>.FirstOrDefault.Value
                             Else
                                 stuHeaderInstr = stuHeaderParas.<w:sdt>.<w:sdtContent>.<w:r>.<w:instrText>.FirstOrDefault.Value
@@ -784,7 +791,7 @@ Public Class word
                         keyHeaderInstr = keyHeaderParas.<w:sdt>.<w:sdtContent>.<w:r>.<w:instrText>.FirstOrDefault.Value
                         If stuHeaderParas.<w:r>.<w:instrText>.Count > 0 Then
                             Dim stuHeaderInstr As String = ""
-                            If stuHeaderParas.<w:r>.<w:instrtext>.Count > 0 Then
+                            If stuHeaderParas.<w:r>.<w:instrText>.Count > 0 Then
                                 stuHeaderInstr = stuHeaderParas.<w:r>.<w:instrText>.FirstOrDefault.Value
                             Else
                                 stuHeaderInstr = stuHeaderParas.<w:sdt>.<w:sdtContent>.<w:r>.<w:instrText>.FirstOrDefault.Value
@@ -844,7 +851,7 @@ Public Class word
                 Dim keyHeaderParas2 = keyHeaderPart2.<pkg:xmlData>.<w:hdr>.<w:p>
                 Dim stuHeaderTexts = stuHeaderParas2.<w:r>.<w:t>
                 Dim keyHeaderTexts = keyHeaderParas2.<w:r>.<w:t>
-                If keyHeaderTexts.FirstOrDefault.Value = stuHeaderTexts.FirstOrDefault.Value And Not stuHeaderTexts.FirstOrDefault.Value = "" Then
+                If keyHeaderTexts.Value = stuHeaderTexts.Value And Not stuHeaderTexts.Value = "" Then
                     score += CSng(keyHeaderTexts.@fen)
                     score += CSng(keyDoc.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
                 End If
@@ -947,6 +954,9 @@ Public Class word
             ' into destRect.
             GetScaleZoomRect(Img.Width, Img.Height, destRect.Width, destRect.Height)
             oGraphic.DrawImage(Img, destRect)
+            Img.Dispose()
+            oGraphic.Dispose()
+            If pb.Image IsNot Nothing Then pb.Image.Dispose()
             pb.Image = bmp
         Catch ex As Exception
 
