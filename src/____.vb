@@ -79,6 +79,7 @@ Public Class 提交试卷
             Next '删除目录下的所有xml文件
 
         Catch ex As Exception
+            MsgBox(ex.Message)
             Exit Sub
         End Try
 
@@ -118,7 +119,7 @@ Public Class 提交试卷
 
 
         ' Changes the address only in the in-memory document. tijiao2 connects using this value.
-        pz.Elements(confige1).Elements(serverip).FirstOrDefault.Value = txtIpad.Text '将IP值写进文件
+        pz.Elements(confige1).Elements(serverip).FirstOrDefault.Value = txtIpad.Text.Trim '将IP值写进文件
         Call tijiao2()
 
     End Sub
@@ -130,7 +131,7 @@ Public Class 提交试卷
         Try
             Dim sendnum2 As Integer = 0
             ' In VB the array bound is the last index, so this buffer holds 4*1024*1024+1 =
-            ' 4,194,305 bytes. A single Read call fills at most that many.
+            ' 4,194,305 bytes. It is sized again to the zip below, so one Read takes all of it.
             Dim buffer As Byte() = New Byte(4 * 1024 * 1024) {}
             Dim buffil As Byte() = New Byte(100) {}
 
@@ -144,6 +145,7 @@ Public Class 提交试卷
             Dim zip As String = appPath & stunum & ".zip"
             Dim fsstream As FileStream
             fsstream = IO.File.OpenRead(zip)
+            ReDim buffer(fsstream.Length)
             Dim readlen As Integer
             readlen = fsstream.Read(buffer, 0, buffer.Length) '将数据流包装进流对象，可以不限定对象总数
             fsstream.Close()
@@ -208,6 +210,8 @@ Public Class 提交试卷
 
             Exit Sub
 
+        Finally
+            If socketsend IsNot Nothing Then socketsend.Close()
         End Try
     End Sub
 
@@ -266,7 +270,8 @@ Public Class 提交试卷
             Return flag
         End If
 
-        Dim zipName As String = compressedFileName & ".zip"
+        ' The zip goes beside the program, where tijiao2 reads it, whatever the working folder.
+        Dim zipName As String = Path.Combine(Application.StartupPath, compressedFileName & ".zip")
 
         If overrideExisting = False Then
             If System.IO.File.Exists(zipName) = True Then
