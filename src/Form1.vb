@@ -120,8 +120,8 @@ Public Class 学生登录
         Dim trand As Integer
         ii = 0
         ' Random.Next excludes its upper bound, so with tcount = 740 the numbers drawn lie in
-        ' 0..738.
-        trand = r.Next(0, tcount - 1)
+        ' 0..739.
+        trand = r.Next(0, tcount)
         tihao2(ii) = trand
         ' The first draw only seeds key 0, so the count starts at 1. The first unused number
         ' overwrites it, and the loop ends with exactly 10 distinct <ti> entries written.
@@ -136,15 +136,15 @@ Public Class 学生登录
                 xele.Add(New XElement(<ti><h><%= trand %></h><k></k></ti>))
                 ii += 1
             End If
-            trand = r.Next(0, tcount - 1)
+            trand = r.Next(0, tcount)
         Loop
         '单选题0-809
         tcount = 810
         Dim xelex = fileDoc.<ti>.<xuanze>.FirstOrDefault()
         ii = 0
-        trand = r.Next(0, tcount - 1)
+        trand = r.Next(0, tcount)
         tihao3(ii) = trand
-        ' Same scheme as the true/false draw: exactly 20 distinct numbers in 0..808.
+        ' Same scheme as the true/false draw: exactly 20 distinct numbers in 0..809.
         Do While tihao3.Count < 20
             '生成是否已经存在相同的题号  
             If tihao3.ContainsValue(trand) Then
@@ -156,7 +156,7 @@ Public Class 学生登录
                 xelex.Add(New XElement(<ti><h><%= trand %></h><k></k></ti>))
                 ii += 1
             End If
-            trand = r.Next(0, tcount - 1)
+            trand = r.Next(0, tcount)
         Loop
         Dim pTc As String = ""
         ' pz must already be loaded from config\peizhi.xxx by btnlogin_Click before this runs.
@@ -351,9 +351,13 @@ Public Class 学生登录
             ' size.
             ReDim buffer(1024 * 1024 * 16)
             socketreceive.ReceiveTimeout = 0
-            ' One Receive call only: data the peer sends after this call returns is not read. A
-            ' return of 0 means the peer closed the connection.
-            r = socketreceive.Receive(buffer)
+            ' A frame can span many segments, so receiving goes on until the peer closes the
+            ' connection (a Receive of 0) or the buffer is full.
+            Dim n As Integer
+            Do
+                n = socketreceive.Receive(buffer, r, buffer.Length - r, SocketFlags.None)
+                r += n
+            Loop While n > 0 AndAlso r < buffer.Length
             If r = 0 Then
                 Return
             End If
@@ -509,6 +513,7 @@ Public Class 学生登录
             path = appPath & "ti\" & no & filename(ii)
             Dim ss As FileStream = File.OpenRead(path)
             Dim len1 As Integer = ss.Read(bytep, 0, bytep.Length)
+            ss.Close()
             Dim list As New List(Of Byte)
             ' The Integer key is narrowed to one Byte, so keys must stay within 0..255.
             list.Add(ii)
