@@ -1,6 +1,7 @@
 Imports System.IO.Compression
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Threading.Tasks
 
 ''' <summary>交卷: the paper goes to the exam server as a length and a zip.</summary>
 Public Class HandInTests
@@ -11,14 +12,20 @@ Public Class HandInTests
         Dim server = New TcpListener(IPAddress.Loopback, 0)
         server.Start()
         Dim prefix = DrawPaperFor(CType(server.LocalEndpoint, IPEndPoint).Port)
+        ' A picture larger than 4 MB, and the program started from another folder.
+        Dim picture(5000000) As Byte
+        Call New Random().NextBytes(picture)
+        File.WriteAllBytes(Folder & "ti/" & prefix & "wordbg.jpg", picture)
+        Environment.CurrentDirectory = Path.GetTempPath()
+        Dim received = Task.Run(Function() Receive(server))
         Dim said = Run(Sub() Forms.学生登录.Button6.PerformClick(), replies:={DialogResult.OK, DialogResult.OK, DialogResult.OK, DialogResult.OK, DialogResult.OK, DialogResult.Yes})
         Assert.Equal("是否提交？提交后不能重做！", said.Last())
         Dim handIn = Forms.提交试卷
         Assert.Equal("考试结束。祝你成功！", handIn.Label2.Text)
         Assert.True(handIn.btnexit.Visible)
-        Dim entries = Receive(server)
+        Dim entries = received.Result
         server.Stop()
-        For Each name In {"ti.xxx", "peizhi.xxx", "peizhi.xxx2", "word.docx", "excel.xlsx", "ppt.pptx"}
+        For Each name In {"ti.xxx", "peizhi.xxx", "peizhi.xxx2", "word.docx", "excel.xlsx", "ppt.pptx", "wordbg.jpg"}
             Assert.Contains(entries.Keys, Function(entry) entry.EndsWith("/" & prefix & name))
         Next
         Assert.Equal("0", XElement.Parse(entries.First(Function(e) e.Key.EndsWith("peizhi.xxx2")).Value).<zongfen>.Value)

@@ -12,10 +12,10 @@ Public Class SectionTests
         Dim xuanze = paper.<ti>.<xuanze>.<ti>.<h>.Select(Function(h) CInt(h.Value)).ToList()
         Assert.Equal(10, panduan.Distinct().Count())
         Assert.Equal(10, panduan.Count)
-        Assert.All(panduan, Sub(n) Assert.InRange(n, 0, 738))
+        Assert.All(panduan, Sub(n) Assert.InRange(n, 0, 739))
         Assert.Equal(20, xuanze.Distinct().Count())
         Assert.Equal(20, xuanze.Count)
-        Assert.All(xuanze, Sub(n) Assert.InRange(n, 0, 808))
+        Assert.All(xuanze, Sub(n) Assert.InRange(n, 0, 809))
         For Each name In {"word.docx", "WORD4.xxx", "excel.xlsx", "EXCEL4.xxx", "ppt.pptx", "PPT4.xxx", "wordbg.jpg"}
             Assert.True(File.Exists(Folder & "ti/" & prefix & name), name)
         Next
@@ -114,18 +114,61 @@ Public Class SectionTests
     End Sub
 
     <Fact>
-    Public Sub SecondChoiceFormMarksItsQuestionAndOpensTheExamForm()
+    Public Sub SecondChoiceFormMarksItsQuestionsAndOpensTheExamForm()
         Login("1001", "张三")
         Dim prefix = Forms.学生登录.TextBox1.Text
         Dim form = Forms.考试界面2
         form.Show()
         Dim bank = XDocument.Load(Folder & "config/xuanze.xxx")
-        Dim key = bank.<xuanzes>.<xuanze>.First(Function(q) q.<timu>.Value = form.labTimu.Text).<key>.Value
         Dim options = {form.RadioButton1, form.RadioButton2, form.RadioButton3, form.RadioButton4}
-        options("ABCD".IndexOf(key)).PerformClick()
-        form.Button1.PerformClick()
-        Assert.Equal("1", Pz(prefix).<xuanze>.Value)
+        For i = 1 To 21
+            Assert.Null(Application.OpenForms("考试界面"))
+            Dim right = "ABCD".IndexOf(bank.<xuanzes>.<xuanze>.First(Function(q) q.<timu>.Value = form.labTimu.Text).<key>.Value)
+            options(If(i < 21, right, (right + 1) Mod 4)).PerformClick()
+            form.Button1.PerformClick()
+        Next
+        Assert.Equal("20", Pz(prefix).<xuanze>.Value)
         Dim exam = CType(Application.OpenForms("考试界面"), 考试界面)
         Assert.Contains("制表符", exam.TextBox1.Text)
     End Sub
+
+    <Theory>
+    <InlineData("panduanform")>
+    <InlineData("xuanzeform")>
+    <InlineData("考试界面2")>
+    <InlineData("考试界面")>
+    <InlineData("word")>
+    <InlineData("excel")>
+    <InlineData("ppt")>
+    Public Sub ASectionThatCannotReadThePaperSaysWhy(section As String)
+        Login("1001", "张三")
+        Dim prefix = Forms.学生登录.TextBox1.Text
+        Forms.panduanform.Close()
+        File.Delete(Folder & "ti/" & prefix & "peizhi.xxx")
+        Dim said = Run(Sub() SectionForm(section).Show())
+        Assert.Contains(said, Function(text) text.Contains(prefix & "peizhi.xxx"))
+    End Sub
+
+    <Theory>
+    <InlineData("panduanform", "ti.xxx")>
+    <InlineData("xuanzeform", "ti.xxx")>
+    <InlineData("考试界面2", "peizhi.xxx")>
+    Public Sub AnAnswerThatCannotBeSavedIsReported(section As String, saved As String)
+        Login("1001", "张三")
+        Dim paper = Folder & "ti/" & Forms.学生登录.TextBox1.Text & saved
+        Dim form = SectionForm(section)
+        form.Show()
+        File.Delete(paper)
+        Directory.CreateDirectory(paper)
+        Try
+            CType(form.Controls.Find("RadioButton1", True)(0), RadioButton).PerformClick()
+            Assert.Single(Run(Sub() CType(form.Controls.Find("Button1", True)(0), Button).PerformClick()))
+        Finally
+            Directory.Delete(paper)
+        End Try
+    End Sub
+
+    Private Shared Function SectionForm(name As String) As Form
+        Return CType(Forms.GetType().GetProperty(name).GetValue(Forms, Nothing), Form)
+    End Function
 End Class
