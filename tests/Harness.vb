@@ -46,6 +46,11 @@ Public MustInherit Class ExamTest
         End Get
     End Property
 
+    ''' <summary>The default instance of the form with this name, as Forms.&lt;name&gt; gives it.</summary>
+    Protected Shared Function SectionForm(name As String) As Form
+        Return CType(Forms.GetType().GetProperty(name).GetValue(Forms, Nothing), Form)
+    End Function
+
     Protected Shared Sub SetShared(name As String, value As Object)
         GetType(学生登录).GetField(name, Hidden).SetValue(Nothing, value)
     End Sub

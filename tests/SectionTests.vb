@@ -167,8 +167,4 @@ Public Class SectionTests
             Directory.Delete(paper)
         End Try
     End Sub
-
-    Private Shared Function SectionForm(name As String) As Form
-        Return CType(Forms.GetType().GetProperty(name).GetValue(Forms, Nothing), Form)
-    End Function
 End Class

@@ -90,7 +90,7 @@ Public Class TaskTests
             End Using
             Assert.True(found, edit(0))
         Next
-        Dim form = CType(Forms.GetType().GetProperty(task).GetValue(Forms, Nothing), Form)
+        Dim form = SectionForm(task)
         form.Show()
         Assert.StartsWith("1.", form.Controls("TextBox1").Text)
         If task = "word" Then Assert.NotNull(CType(form.Controls("PictureBox1"), PictureBox).Image)
