@@ -260,10 +260,10 @@ Public Class excel
     End Sub
     Private Sub closeallexcel()
         Try
-            Dim gcword As System.Diagnostics.Process()
-            gcword = System.Diagnostics.Process.GetProcessesByName("EXCEL")
-            For s11 = 0 To gcword.Count - 1
-                gcword(s11).Kill()
+            Dim gcexcel As System.Diagnostics.Process()
+            gcexcel = System.Diagnostics.Process.GetProcessesByName("EXCEL")
+            For s11 = 0 To gcexcel.Count - 1
+                gcexcel(s11).Kill()
             Next
         Catch ex As Exception
 
@@ -272,10 +272,10 @@ Public Class excel
     End Sub
     Private Sub closeallppt()
         Try
-            Dim gcword As System.Diagnostics.Process()
-            gcword = System.Diagnostics.Process.GetProcessesByName("POWERPNT")
-            For s11 = 0 To gcword.Count - 1
-                gcword(s11).Kill()
+            Dim gcppt As System.Diagnostics.Process()
+            gcppt = System.Diagnostics.Process.GetProcessesByName("POWERPNT")
+            For s11 = 0 To gcppt.Count - 1
+                gcppt(s11).Kill()
             Next
         Catch ex As Exception
 

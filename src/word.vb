@@ -246,9 +246,9 @@ Public Class word
 
     Private Sub closeallexcel()
         Try
-            Dim allword = System.Diagnostics.Process.GetProcessesByName("EXCEL")
-            For i As Integer = 0 To allword.Count - 1
-                allword(i).Kill()
+            Dim allexcel = System.Diagnostics.Process.GetProcessesByName("EXCEL")
+            For i As Integer = 0 To allexcel.Count - 1
+                allexcel(i).Kill()
             Next
         Catch ex As Exception
 
@@ -257,9 +257,9 @@ Public Class word
 
     Private Sub closeallppt()
         Try
-            Dim allword = System.Diagnostics.Process.GetProcessesByName("POWERPNT")
-            For i As Integer = 0 To allword.Count - 1
-                allword(i).Kill()
+            Dim allppt = System.Diagnostics.Process.GetProcessesByName("POWERPNT")
+            For i As Integer = 0 To allppt.Count - 1
+                allppt(i).Kill()
             Next
         Catch ex As Exception
 

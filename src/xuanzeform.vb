@@ -84,7 +84,7 @@ Public Class xuanzeform
         Return table
     End Function
 
-    Private Sub xuanzeform3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub xuanzeform_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             Dim size2 As Size = System.Windows.Forms.SystemInformation.PrimaryMonitorSize '用于获取主显示器的大小
             Dim height2 As Integer = size2.Height

@@ -248,7 +248,7 @@ Public Class 提交试卷
 
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles btnSend.Click
+    Private Sub btnSend_Click(sender As Object, e As EventArgs) Handles btnSend.Click
 
         'IP本来是发送的格式，还是重组XML为自己所用
         pz.Elements.FirstOrDefault.SetElementValue("serverip", txtIpad.Text.Trim) '修改面的某一些值

@@ -96,7 +96,7 @@ Partial Public Class 考试界面
     ''' Docks the form in the right two ninths of the primary screen. On a 1920x1080 screen: height2
     ''' = 1040, formwidth = 1493, Left = 1477, Width = 442.
     ''' </summary>
-    Private Sub 学生界面_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub 考试界面_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
 
 
@@ -144,7 +144,7 @@ Partial Public Class 考试界面
     End Sub
 
     '下一题
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Try
 
 
