@@ -211,10 +211,10 @@ Partial Public Class 考试界面
         End Try
     End Sub
     Private Sub loadword()
-        Dim rknum As XNamespace = ""
-        Dim ti = rknum.GetName("ti")
-        Dim caozuo = rknum.GetName("caozuo")
-        Dim wordname = rknum.GetName("word")
+        Dim xmlNs As XNamespace = ""
+        Dim ti = xmlNs.GetName("ti")
+        Dim caozuo = xmlNs.GetName("caozuo")
+        Dim wordname = xmlNs.GetName("word")
         Try
 
             wordApp = CreateObject("word.Application", "")
@@ -237,10 +237,10 @@ Partial Public Class 考试界面
         End Try
     End Sub
     Private Sub loadppt()
-        Dim rknum As XNamespace = ""
-        Dim ti = rknum.GetName("ti")
-        Dim caozuo = rknum.GetName("caozuo")
-        Dim pptname = rknum.GetName("ppt")
+        Dim xmlNs As XNamespace = ""
+        Dim ti = xmlNs.GetName("ti")
+        Dim caozuo = xmlNs.GetName("caozuo")
+        Dim pptname = xmlNs.GetName("ppt")
         Try
 
             pptApp = CreateObject("powerpoint.Application", "")
@@ -262,10 +262,10 @@ Partial Public Class 考试界面
     End Sub
     Private Sub loadexcel()
         ' The empty namespace lets these names match unprefixed elements in xmlti.
-        Dim rknum As XNamespace = ""
-        Dim ti = rknum.GetName("ti")
-        Dim caozuo = rknum.GetName("caozuo")
-        Dim excelname = rknum.GetName("excel")
+        Dim xmlNs As XNamespace = ""
+        Dim ti = xmlNs.GetName("ti")
+        Dim caozuo = xmlNs.GetName("caozuo")
+        Dim excelname = xmlNs.GetName("excel")
         Try
 
             ExcelApp = CreateObject("excel.Application", "")

@@ -16,7 +16,7 @@ Partial Public Class 考试界面
 
     ' yueppt runs On Error Resume Next, so its queries may not capture a local or Me: the
     ' values that they use are kept here, and set where they were declared.
-    Private Shared bug11, bugnum1 As Integer
+    Private Shared imageNo, slideNo As Integer
     Private Sub yueppt()
         ' Any statement that throws (a missing part, an absent attribute, a failed conversion) is
         ' skipped and marking carries on, so one broken check does not stop the rest from being
@@ -47,14 +47,14 @@ Partial Public Class 考试界面
         'ppt基本要求，图片
         '*****************************************************************************
 
-        For bug11 = 1 To 3
+        For imageNo = 1 To 3
             ' Only the images image11, image12 and image13 are checked.
             Dim xml1 = (From xx In part1 _
-                                               Where xx.@pkg:name = "/ppt/media/image1" & bug11 & ".jpeg"
+                                               Where xx.@pkg:name = "/ppt/media/image1" & imageNo & ".jpeg"
                        Select xx)
 
             Dim xml = (From xx In part2 _
-                                               Where xx.@pkg:name = "/ppt/media/image1" & bug11 & ".jpeg"
+                                               Where xx.@pkg:name = "/ppt/media/image1" & imageNo & ".jpeg"
                        Select xx)
 
             If xml.Count > 0 Then
@@ -70,16 +70,16 @@ Partial Public Class 考试界面
 
         ' Only slides 1 to 3 are marked. A slide missing from the student's file earns nothing,
         ' including its animation and transition marks.
-        For bugnum1 = 1 To 3
+        For slideNo = 1 To 3
             Dim xml1 = (From xx In part2 _
-                                               Where xx.@pkg:name = "/ppt/slides/slide" & bugnum1 & ".xml"
+                                               Where xx.@pkg:name = "/ppt/slides/slide" & slideNo & ".xml"
                        Select xx).FirstOrDefault
 
 
             If xml1 IsNot Nothing Then
 
                 Dim xml0 = (From xx In part1 _
-                                               Where xx.@pkg:name = "/ppt/slides/slide" & bugnum1 & ".xml"
+                                               Where xx.@pkg:name = "/ppt/slides/slide" & slideNo & ".xml"
                            Select xx).FirstOrDefault
 
 
@@ -150,7 +150,7 @@ Partial Public Class 考试界面
                 End If
                 '******************超链接，第一张幻灯片********************
 
-                If bugnum1 = 1 Then
+                If slideNo = 1 Then
                     ' The hyperlink is checked only on slide 1, using the action of the first
                     ' hlinkClick found on any shape.
                     If list2.<p:txBody>.<a:p>.<a:r>.<a:rPr>.<a:hlinkClick>.Count > 0 Then
@@ -163,7 +163,7 @@ Partial Public Class 考试界面
 
                 End If
                 '********自定义动画********************
-                If bugnum1 = 2 Or bugnum1 = 3 Then
+                If slideNo = 2 Or slideNo = 3 Then
                     ' This path reaches the first effect in the main click sequence. Its nodeType
                     ' and presetID each earn a separate mark.
                     If xml1.<pkg:xmlData>.<p:sld>.<p:timing>.<p:tnLst>.<p:par>.<p:cTn>.<p:childTnLst>.<p:seq>.<p:cTn>.<p:childTnLst>.<p:par>.<p:cTn>.<p:childTnLst>.<p:par>.<p:cTn>.<p:childTnLst>.<p:par>.<p:cTn>.Count > 0 And xml0.<pkg:xmlData>.<p:sld>.<p:timing>.<p:tnLst>.<p:par>.<p:cTn>.<p:childTnLst>.<p:seq>.<p:cTn>.<p:childTnLst>.<p:par>.<p:cTn>.<p:childTnLst>.<p:par>.<p:cTn>.<p:childTnLst>.<p:par>.<p:cTn>.Count > 0 Then

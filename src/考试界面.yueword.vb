@@ -37,7 +37,7 @@ Partial Public Class 考试界面
         ' Without the student's saved document nothing can be marked, so the score stays as it was.
         If xmldoc Is Nothing Then Exit Sub
         Dim part = xmldoc.<pkg:package>.<pkg:part>
-        Dim bame As Single = 0
+        Dim score As Single = 0
 
         ' xmle and tore are the direct children of w:body (paragraphs, tables, body sectPr).
         ' Queries built on them reach only those children and the paths named from them.
@@ -53,7 +53,7 @@ Partial Public Class 考试界面
             ' And does not short-circuit, so @w:num is read even from an empty list, where it is
             ' Nothing. Only the first w:cols with a num is compared on each side.
             If pand.Count > 0 And pando.Count > 0 And pand.@w:num = pando.@w:num Then
-                bame = bame + CSng(partw.<pkg:xmlData>.<w:document>.<w:body>.<w:sectPr>.<w:cols>.@fen)
+                score = score + CSng(partw.<pkg:xmlData>.<w:document>.<w:body>.<w:sectPr>.<w:cols>.@fen)
             End If
         End If
 
@@ -61,7 +61,7 @@ Partial Public Class 考试界面
         ' column count, so columns can earn that fen twice.
         Dim gzna = From item In part.<pkg:xmlData>.<w:document>...<w:cols> Where item.@w:sep = "1"
         If gzna.Count > 0 Then
-            bame = bame + CSng(partw.<pkg:xmlData>.<w:document>.<w:body>.<w:sectPr>.<w:cols>.@fen)
+            score = score + CSng(partw.<pkg:xmlData>.<w:document>.<w:body>.<w:sectPr>.<w:cols>.@fen)
         End If
         If xmlo.<pkg:package>.<sc>.<sc>.<neirong>.FirstOrDefault.Value = "制表符" Then
             ' Counts tabs left in student runs directly under the body; fewer tabs left earns
@@ -72,14 +72,14 @@ Partial Public Class 考试界面
                 ' Partial credit scales with the tabs removed. With geshu 5, 2 tabs left and fen
                 ' 4, the score is (5 - 2) * 4 / 5 = 2.4. Nothing is given when the student still
                 ' has geshu tabs or more.
-                bame = bame + (zongre - youre) * CSng(xmlo.<pkg:package>.<sc>.<sc>.FirstOrDefault.@fen) / zongre
+                score = score + (zongre - youre) * CSng(xmlo.<pkg:package>.<sc>.<sc>.FirstOrDefault.@fen) / zongre
             End If
         ElseIf xmlo.<pkg:package>.<sc>.<sc>.<neirong>.FirstOrDefault.Value = "空格" Then
             ' Nothing is given if the first student run text carries xml:space. Otherwise youre
             ' stays 0 and the full fen is paid.
             Dim youre = (From item In tore.<w:r>.<w:t>.@xml:space Select item).Count
             If youre = 0 Then
-                bame = bame + CSng(xmlo.<pkg:package>.<sc>.<sc>.FirstOrDefault.@fen)
+                score = score + CSng(xmlo.<pkg:package>.<sc>.<sc>.FirstOrDefault.@fen)
             End If
         End If
         gzentth = xmlo.<pkg:package>.<th>.<th>.<neirong>.FirstOrDefault.Value
@@ -93,7 +93,7 @@ Partial Public Class 考试界面
             ' An occurrence pays only if its run has more than two formatting properties. The
             ' number of occurrences is limited only by the final cap of 30.
             If your(uu).Parent.<w:rPr>.Elements().Count > 2 Then
-                bame = bame + danentb
+                score = score + danentb
             End If
         Next
         Dim prezuo As Integer = xmle.Count
@@ -146,7 +146,7 @@ Partial Public Class 考试界面
             ' Padding with "12345" keeps Substring(0, 5) from throwing on short text; "abc"
             ' becomes "abc12". Only the first five characters after trimming are compared.
             If (pitgzerzuo.Trim & "12345").Substring(0, 5) = (dentgzerzuo.Trim & "12345").Substring(0, 5) Then
-                bame = bame + CSng(xmlo.<pkg:package>.<yd>.<yd>.<w:p>.<w:r>.<w:t>.@fen)
+                score = score + CSng(xmlo.<pkg:package>.<yd>.<yd>.<w:p>.<w:r>.<w:t>.@fen)
             End If
         End If
 
@@ -172,25 +172,25 @@ Partial Public Class 考试界面
             ' when both sides lack the value. The wrap checks add IsNot Nothing to rule that out.
             ' The extent fen is paid once for width and again for height.
             If xwho = pwho Then
-                bame = bame + CSng(toppict.<wp:extent>.@fen)
+                score = score + CSng(toppict.<wp:extent>.@fen)
             End If
             If xhes = phes Then
-                bame = bame + CSng(toppict.<wp:extent>.@fen)
+                score = score + CSng(toppict.<wp:extent>.@fen)
             End If
             If xialzerb = philzerb Then
-                bame = bame + CSng(toppict.<wp:positionH>.@fen)
+                score = score + CSng(toppict.<wp:positionH>.@fen)
             End If
             If xasugzth = pasugzth And xasugzth IsNot Nothing Then
-                bame = bame + CSng(toppict.<wp:wrapThrough>.@fen)
+                score = score + CSng(toppict.<wp:wrapThrough>.@fen)
             End If
             If xass = pass And xass IsNot Nothing Then
-                bame = bame + CSng(toppict.<wp:wrapTight>.@fen)
+                score = score + CSng(toppict.<wp:wrapTight>.@fen)
             End If
         End If
 
         ' Only tables placed directly in the body are examined.
         If tore.<w:tr>.Count > 0 Then
-            Dim tablebame As Single = 0
+            Dim tableScore As Single = 0
             ' The first key cell run with text carries the table fen.
             Dim gzparant = (From item In xmle.<w:tr>.<w:tc>.<w:p>.<w:r> Where item.<w:t>.Value <> "" Select item).FirstOrDefault
             If tore.<w:tr>.<w:tc>.<w:p>.<w:r>.Count > 0 Then
@@ -201,30 +201,30 @@ Partial Public Class 考试界面
                     If xiang.<w:t>.Value.Trim = gzparant.<w:t>.Value.Trim Then
                         ' Each payment is half the key fen; for example, fen 2 gives 1. It is paid
                         ' here, again when the cell paragraph counts match, and again when the
-                        ' student table has no row height, so up to 3 in total. tablebame stays 0
+                        ' student table has no row height, so up to 3 in total. tableScore stays 0
                         ' when the first texts differ, so the other two payments then add nothing.
-                        tablebame = CSng(gzparant.@fen) / 2
+                        tableScore = CSng(gzparant.@fen) / 2
                     End If
-                    bame = bame + tablebame
+                    score = score + tableScore
                 End If
                 If heng = zong Then
-                    bame = bame + tablebame
+                    score = score + tableScore
                 End If
             End If
             ' Compares the vertical alignment of the first cell that has one on each side.
             Dim gzvalign As String = xmle.<w:tr>.<w:tc>.<w:tcPr>.<w:vAlign>.@w:val
             If tore.<w:tr>.<w:tc>.<w:tcPr>.<w:vAlign>.@w:val = gzvalign Then
-                bame = bame + CSng(xmle.<w:tr>.<w:tc>.<w:tcPr>.<w:vAlign>.@fen)
+                score = score + CSng(xmle.<w:tr>.<w:tc>.<w:tcPr>.<w:vAlign>.@fen)
             End If
             If tore.<w:tr>.<w:trPr>.<w:trHeight>.Count > 0 Then
                 ' Row height is taken from the last row with properties on each side, and w:val is
                 ' in twips.
                 Dim gzheight As String = xmle.<w:tr>.<w:trPr>.LastOrDefault.<w:trHeight>.@w:val
                 If tore.<w:tr>.<w:trPr>.LastOrDefault.<w:trHeight>.@w:val = gzheight Then
-                    bame = bame + CSng(xmle.<w:tr>.<w:trPr>.LastOrDefault.<w:trHeight>.@fen)
+                    score = score + CSng(xmle.<w:tr>.<w:trPr>.LastOrDefault.<w:trHeight>.@fen)
                 End If
             Else
-                bame = bame + tablebame
+                score = score + tableScore
             End If
         End If
 
@@ -242,19 +242,19 @@ Partial Public Class 考试界面
             If tore.<w:pPr>.<w:jc>.Count > 0 Then
                 Dim tojc As String = tore.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                 If gzjc = tojc Then
-                    bame = bame + CSng(xmle.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                    score = score + CSng(xmle.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
                 End If
             End If
             If tore.<w:r>.<w:rPr>.<w:rFonts>.Count > 0 Then
                 Dim tofont As String = tore.<w:r>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:eastAsia
                 If gzfont = tofont Then
-                    bame = bame + CSng(xmle.<w:r>.<w:rPr>.<w:rFonts>.FirstOrDefault.@fen)
+                    score = score + CSng(xmle.<w:r>.<w:rPr>.<w:rFonts>.FirstOrDefault.@fen)
                 End If
             End If
             If tore.<w:r>.<w:rPr>.<w:sz>.Count > 0 Then
                 Dim tosize As String = tore.<w:r>.<w:rPr>.<w:sz>.FirstOrDefault.@w:val
                 If gzsize = tosize Then
-                    bame = bame + CSng(xmle.<w:r>.<w:rPr>.<w:sz>.FirstOrDefault.@fen)
+                    score = score + CSng(xmle.<w:r>.<w:rPr>.<w:sz>.FirstOrDefault.@fen)
                 End If
             End If
             If tore.<w:pPr>.<w:spacing>.Count > 0 Then
@@ -263,7 +263,7 @@ Partial Public Class 考试界面
                 If tobefore <> "" Then
                     If gzbefore = tobefore Then
                         ' Spacing before and afterLines both pay the same spacing fen.
-                        bame = bame + CSng(xmle.<w:pPr>.<w:spacing>.FirstOrDefault.@fen)
+                        score = score + CSng(xmle.<w:pPr>.<w:spacing>.FirstOrDefault.@fen)
                     End If
                 End If
             End If
@@ -271,7 +271,7 @@ Partial Public Class 考试界面
                 Dim toafter As String = tore.<w:pPr>.<w:spacing>.FirstOrDefault.@w:afterLines
                 If toafter <> "" Then
                     If gzafter = toafter Then
-                        bame = bame + CSng(xmle.<w:pPr>.<w:spacing>.FirstOrDefault.@fen)
+                        score = score + CSng(xmle.<w:pPr>.<w:spacing>.FirstOrDefault.@fen)
                     End If
                 End If
             End If
@@ -291,20 +291,20 @@ Partial Public Class 考试界面
         ' nothing, so an unchanged default earns no points. All four margins pay the same pgMar
         ' fen.
         If gzleft <> "1800" And gzleft = toleft Then
-            bame = bame + CSng(xmle.<w:pgMar>.@fen)
+            score = score + CSng(xmle.<w:pgMar>.@fen)
         End If
         If gzright <> "1800" And gzright = toright Then
-            bame = bame + CSng(xmle.<w:pgMar>.@fen)
+            score = score + CSng(xmle.<w:pgMar>.@fen)
         End If
         If gztop <> "1440" And gztop = totop Then
-            bame = bame + CSng(xmle.<w:pgMar>.@fen)
+            score = score + CSng(xmle.<w:pgMar>.@fen)
         End If
         If gzbottom <> "1440" And gzbottom = tobottom Then
-            bame = bame + CSng(xmle.<w:pgMar>.@fen)
+            score = score + CSng(xmle.<w:pgMar>.@fen)
         End If
         ' Page width is compared without the default exclusion.
         If gzwidth = towidth Then
-            bame = bame + CSng(xmle.<w:pgSz>.@fen)
+            score = score + CSng(xmle.<w:pgSz>.@fen)
         End If
 
         head = ""
@@ -350,7 +350,7 @@ Partial Public Class 考试界面
                     If prefoot.<w:r>.<w:t>.Count > 0 Then
                         Dim pretext As String = prefoot.<w:r>.<w:t>.FirstOrDefault.Value
                         If nowtext = pretext Then
-                            bame = bame + CSng(nowfoot.<w:r>.<w:t>.FirstOrDefault.@fen)
+                            score = score + CSng(nowfoot.<w:r>.<w:t>.FirstOrDefault.@fen)
                         End If
                     End If
                     ' The field code is compared only when the key's footer text has no fen or a
@@ -364,7 +364,7 @@ Partial Public Class 考试界面
                                 prescript = prefoot.<w:sdt>.<w:sdtContent>.<w:r>.<w:instrText>.FirstOrDefault.Value
                             End If
                             If nowscript = prescript Then
-                                bame = bame + CSng(nowfoot.<w:r>.<w:instrText>.FirstOrDefault.@fen)
+                                score = score + CSng(nowfoot.<w:r>.<w:instrText>.FirstOrDefault.@fen)
                             End If
                         End If
                     End If
@@ -376,7 +376,7 @@ Partial Public Class 考试界面
                             If prefoot.<w:pPr>.<w:jc>.Count > 0 Then
                                 Dim prejc As String = prefoot.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                                 If prealign = prejc Then
-                                    bame = bame + CSng(nowfoot.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                    score = score + CSng(nowfoot.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
                                 End If
                             End If
                         Else
@@ -384,7 +384,7 @@ Partial Public Class 考试界面
                             If prefoot.<w:pPr>.<w:jc>.Count > 0 Then
                                 Dim prejc2 As String = prefoot.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                                 If prealign = prejc2 Then
-                                    bame = bame + CSng(nowpart.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                    score = score + CSng(nowpart.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
                                 End If
                             End If
                         End If
@@ -393,7 +393,7 @@ Partial Public Class 考试界面
                         If prepart.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count > 0 And nowpart.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count > 0 Then
                             Dim prejc3 As String = prepart.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                             If prealign = prejc3 Then
-                                bame = bame + CSng(nowpart.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                score = score + CSng(nowpart.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
                             End If
                         End If
                     Else
@@ -405,13 +405,13 @@ Partial Public Class 考试界面
                         If prefoot.<w:pPr>.<w:rPr>.Count > 0 Then
                             Dim prefont As String = prefoot.<w:pPr>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:ascii
                             If prealign = prefont Then
-                                bame = bame + CSng(nowfoot.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
+                                score = score + CSng(nowfoot.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
                             End If
                         End If
                         If prepart.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:rPr>.Count > 0 Then
                             Dim prefont2 As String = prepart.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:ascii
                             If prealign = prefont2 Then
-                                bame = bame + CSng(nowfoot.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
+                                score = score + CSng(nowfoot.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
                             End If
                         End If
                     End If
@@ -443,7 +443,7 @@ Partial Public Class 考试界面
                     If prefoot2.<w:r>.<w:t>.Count > 0 Then
                         Dim pretext2 As String = prefoot2.<w:r>.<w:t>.FirstOrDefault.Value
                         If nowtext2 = pretext2 Then
-                            bame = bame + CSng(nowfoot2.<w:r>.<w:t>.FirstOrDefault.@fen)
+                            score = score + CSng(nowfoot2.<w:r>.<w:t>.FirstOrDefault.@fen)
                         End If
                     End If
                     If xmlo.<pkg:package>.<ymyj>.<ymyj>.<geshi>.Value.Trim = "对齐格式" Then
@@ -461,15 +461,15 @@ Partial Public Class 考试界面
                                 If nowpart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.Count > 0 Then
                                     nowalign2 = nowpart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                                     If nowalign2 = prealign2 And prealign2 <> "" Then
-                                        bame = bame + CSng(nowpart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:jc>.@fen)
+                                        score = score + CSng(nowpart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:jc>.@fen)
                                         ' A matching alignment also pays the ymyj fen.
-                                        bame = bame + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
+                                        score = score + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
                                     End If
                                 ElseIf nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count > 0 Then
                                     nowalign2 = nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                                     If nowalign2 = prealign2 And prealign2 <> "" Then
-                                        bame = bame + CSng(nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
-                                        bame = bame + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
+                                        score = score + CSng(nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                        score = score + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
                                     End If
                                 End If
                             End If
@@ -492,11 +492,11 @@ Partial Public Class 考试界面
                                 If nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count > 0 Then
                                     nowalign2 = nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                                     If nowalign2 = prealign2 And prealign2 <> "" Then
-                                        bame = bame + CSng(nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                        score = score + CSng(nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
                                     End If
                                 End If
                                 If nowalign2 = prealign2 And prealign2 <> "" Then
-                                    bame = bame + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
+                                    score = score + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
                                 End If
                             End If
                         End If
@@ -509,13 +509,13 @@ Partial Public Class 考试界面
                         If prefoot2.<w:pPr>.<w:rPr>.Count > 0 Then
                             prealign2 = prefoot2.<w:pPr>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:ascii
                             If nowalign2 = prealign2 Then
-                                bame = bame + CSng(nowfoot2.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
+                                score = score + CSng(nowfoot2.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
                             End If
                         End If
                         If prepart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:rPr>.Count > 0 Then
                             prealign2 = prepart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:ascii
                             If nowalign2 = prealign2 Then
-                                bame = bame + CSng(nowfoot2.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
+                                score = score + CSng(nowfoot2.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
                             End If
                         End If
                     End If
@@ -537,7 +537,7 @@ Partial Public Class 考试界面
                     If prehdrp.<w:r>.<w:t>.Count > 0 Then
                         Dim prehdrtext As String = prehdrp.<w:r>.<w:t>.FirstOrDefault.Value
                         If nowhdrtext = prehdrtext Then
-                            bame = bame + CSng(nowhdrp.<w:r>.<w:t>.FirstOrDefault.@fen)
+                            score = score + CSng(nowhdrp.<w:r>.<w:t>.FirstOrDefault.@fen)
                         End If
                     End If
                     Dim nowhdrscript As String = ""
@@ -560,7 +560,7 @@ Partial Public Class 考试界面
                                 prehdrscript = prehdrp.<w:sdt>.<w:sdtContent>.<w:r>.<w:instrText>.FirstOrDefault.Value
                             End If
                             If nowhdrscript = prehdrscript Then
-                                bame = bame + CSng(nowhdrp.<w:r>.<w:instrText>.FirstOrDefault.@fen)
+                                score = score + CSng(nowhdrp.<w:r>.<w:instrText>.FirstOrDefault.@fen)
                             End If
                         End If
                     End If
@@ -573,13 +573,13 @@ Partial Public Class 考试界面
                         If prehdrp.<w:pPr>.<w:jc>.Count > 0 Then
                             Dim prehdralign As String = prehdrp.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                             If nowhdralign = prehdralign Then
-                                bame = bame + CSng(nowhdrp.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                score = score + CSng(nowhdrp.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
                             End If
                         End If
                         If prehdrpart.<pkg:xmlData>.<w:hdr>.<w:p>.<w:pPr>.<w:jc>.Count > 0 Then
                             Dim prehdralign2 As String = prehdrpart.<pkg:xmlData>.<w:hdr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                             If nowhdralign = prehdralign2 Then
-                                bame = bame + CSng(nowhdrpart.<pkg:xmlData>.<w:hdr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                                score = score + CSng(nowhdrpart.<pkg:xmlData>.<w:hdr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
                             End If
                         End If
                     Else
@@ -591,7 +591,7 @@ Partial Public Class 考试界面
                         If prehdrp.<w:pPr>.<w:rPr>.Count > 0 Then
                             Dim prehdrfont As String = prehdrp.<w:pPr>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:ascii
                             If nowhdralign = prehdrfont Then
-                                bame = bame + CSng(nowhdrp.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
+                                score = score + CSng(nowhdrp.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
                             End If
                         End If
                     End If
@@ -615,8 +615,8 @@ Partial Public Class 考试界面
                 Dim nowhdrt = nowhdrp2.<w:r>.<w:t>
                 If nowhdrt.Value = prehdrt.Value And prehdrt.Value <> "" Then
                     ' Matching non-empty header text pays both the text fen and the ymyj fen.
-                    bame = bame + CSng(nowhdrt.@fen)
-                    bame = bame + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
+                    score = score + CSng(nowhdrt.@fen)
+                    score = score + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
                 End If
                 Dim prehdralign3 As String = ""
                 Dim nowhdralign3 As String = ""
@@ -632,14 +632,14 @@ Partial Public Class 考试界面
                         End If
                         nowhdralign3 = nowhdrp2.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                         If nowhdralign3 = prehdralign3 And prehdralign3 <> "" Then
-                            bame = bame + CSng(nowhdrp2.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                            score = score + CSng(nowhdrp2.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
                         End If
                     End If
                 ElseIf nowhdrp2.<w:pPr>.<w:rPr>.Count > 0 And prehdrp2.<w:pPr>.<w:rPr>.Count > 0 Then
                     nowhdralign3 = nowhdrp2.<w:pPr>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:ascii
                     prehdralign3 = prehdrp2.<w:pPr>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:ascii
                     If nowhdralign3 = prehdralign3 And prehdralign3 <> "" Then
-                        bame = bame + CSng(nowhdrp2.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
+                        score = score + CSng(nowhdrp2.<w:pPr>.<w:rPr>.FirstOrDefault.@fen)
                     End If
                 End If
             End If
@@ -660,31 +660,31 @@ Partial Public Class 考试界面
             Dim tofirstline As String = tostyle.<w:pPr>.<w:ind>.@w:firstLine
             Dim toline As String = tostyle.<w:pPr>.<w:spacing>.@w:line
             If gzeastasia = toeastasia Then
-                bame = bame + CSng(gzstyle.<w:rPr>.<w:rFonts>.@fen)
+                score = score + CSng(gzstyle.<w:rPr>.<w:rFonts>.@fen)
             End If
             If gzsz = tosz Then
-                bame = bame + CSng(gzstyle.<w:rPr>.<w:sz>.@fen)
+                score = score + CSng(gzstyle.<w:rPr>.<w:sz>.@fen)
             End If
             If gzfirstline = tofirstline Then
-                bame = bame + CSng(gzstyle.<w:pPr>.<w:ind>.@fen)
+                score = score + CSng(gzstyle.<w:pPr>.<w:ind>.@fen)
             End If
             If gzline = toline Then
-                bame = bame + CSng(gzstyle.<w:pPr>.<w:spacing>.@fen)
+                score = score + CSng(gzstyle.<w:pPr>.<w:spacing>.@fen)
             End If
         End If
 
         ' The total is clamped to 0–30. Fractional fen values make the total fractional, for
         ' example 27.4.
-        If bame > 30 Then
-            bame = 30
+        If score > 30 Then
+            score = 30
         End If
-        If bame < 0 Then
-            bame = 0
+        If score < 0 Then
+            score = 0
         End If
 
         ' The score is stored as text. This line is reached even when earlier steps raised errors,
         ' because On Error Resume Next keeps going.
-        pz.<confige>.<word>.Value = bame.ToString
+        pz.<confige>.<word>.Value = score.ToString
         doyueword = True
     End Sub
 End Class

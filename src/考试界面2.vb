@@ -35,12 +35,12 @@ Public Class 考试界面2
         Dim timu As XName = nsns.GetName("timu")
         Try
             Dim screen As Size = System.Windows.Forms.SystemInformation.PrimaryMonitorSize
-            Dim b As Integer = screen.Height
-            Dim c As Integer = screen.Width
+            Dim screenHeight As Integer = screen.Height
+            Dim screenWidth As Integer = screen.Width
 
             ' The Double result is rounded into Top, e.g. screen 1080, form 400 gives 340.
-            Me.Top = (b - Me.Height) / 2
-            Me.Left = (c - Me.Width) / 2
+            Me.Top = (screenHeight - Me.Height) / 2
+            Me.Left = (screenWidth - Me.Width) / 2
 
 
             appPath = Application.StartupPath
@@ -57,7 +57,7 @@ Public Class 考试界面2
             Invoke(getstunum)
             file = getpzpath()
             pz = XDocument.Load(file)
-            Dim job2 As New Random
+            Dim r As New Random
             Dim js As Integer = 0
             ' Needs at least 21 elements under xuanzes, or this loop never ends. Keys end up 0 to
             ' 20 with distinct values.
@@ -65,7 +65,7 @@ Public Class 考试界面2
 
                 ' The upper bound is exclusive, giving 0 to count-1, and every child is assumed to
                 ' be a xuanze with one timu.
-                Dim a As Integer = job2.Next(0, xuanze.Elements(xuanzes).Elements().Count)
+                Dim a As Integer = r.Next(0, xuanze.Elements(xuanzes).Elements().Count)
                 If tihao2.ContainsValue(a) = True Then
 
                 Else
