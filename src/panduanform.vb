@@ -69,7 +69,7 @@ Public Class panduanform
     ''' Returns Nothing on a missing argument or a failed query, after showing the error message.
     ''' </summary>
     Private Function ReadDataFromDB(ByVal sql As String, ByVal odConnection As OleDbConnection) As DataTable
-        If sql Is Nothing Or sql Is Nothing Or odConnection Is Nothing Then
+        If sql Is Nothing Or odConnection Is Nothing Then
             Return Nothing
         End If
 

@@ -68,7 +68,7 @@ Public Class xuanzeform
     ''' message. Later row access then throws and is caught.
     ''' </summary>
     Private Function ReadDataFromDB(ByVal sql As String, ByVal odConnection As OleDbConnection) As DataTable
-        If sql Is Nothing Or sql Is Nothing Or odConnection Is Nothing Then
+        If sql Is Nothing Or odConnection Is Nothing Then
             Return Nothing
         End If
         Dim table As New DataTable

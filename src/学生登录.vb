@@ -78,13 +78,11 @@ Public Class 学生登录
     ''' files for the drawn sets.
     ''' </summary>
     Private Sub chouti()
-        Dim k = 10000
-
         Dim appPathti = "ti\"
         Dim appPathword = "word\"
         Dim appPathexcel = "excel\"
         Dim appPathppt = "ppt\"
-        Dim fileDoc As XDocument = New XDocument()
+        Dim fileDoc As XDocument
 
         Dim r = New Random()
         Dim tihaols() As Integer
@@ -175,8 +173,6 @@ Public Class 学生登录
         xml0.Add(New XElement(wordti.<caozuo>.<word>.FirstOrDefault()))
         xml0.Add(New XElement(excelti.<caozuo>.<excel>.FirstOrDefault()))
         xml0.Add(New XElement(pptti.<caozuo>.<ppt>.FirstOrDefault()))
-
-        k += 1
 
         ' Captured before TextBox1 is overwritten at the end of this method.
         pTc = TextBox1.Text.Trim()
@@ -522,8 +518,7 @@ Public Class 学生登录
             ' Send may accept fewer bytes than asked, so sending repeats until the key byte plus
             ' len1 data bytes are out.
             Do While intf < (len1 + 1)
-                Dim tt As Integer = 0
-                tt = socketsend.Send(bytes, intf, len1 + 1 - intf, SocketFlags.None)
+                Dim tt As Integer = socketsend.Send(bytes, intf, len1 + 1 - intf, SocketFlags.None)
                 If tt <= 0 Then
                     Exit Sub
                 End If

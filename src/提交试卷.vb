@@ -85,7 +85,6 @@ Public Class 提交试卷
 
     End Sub
     Public Sub tijiao()
-        Dim path As String = ""
         Dim xmlNs As XNamespace = XNamespace.Get("")
         Dim confige1 As XName = xmlNs.GetName("confige")
 
@@ -98,12 +97,6 @@ Public Class 提交试卷
         Dim ppt As XName = xmlNs.GetName("ppt")
         Dim eleName As XName = xmlNs.GetName("zongfen")
         Dim serverip As XName = xmlNs.GetName("serverip")
-        path = ""
-        path = Application.StartupPath
-
-        If Not path.EndsWith("\") Then
-            path = path & "\"
-        End If
 
         Label1.Text = "姓名：" & pz.Elements(confige1).Elements(name).FirstOrDefault.Value & vbCrLf
         Label1.Text &= "学号：" & pz.Elements(confige1).Elements(no).FirstOrDefault.Value & vbCrLf
