@@ -21,7 +21,7 @@ Partial Public Class 考试界面
         ProgressBar1.Value = 10
         Dim f As Integer = excelwkb.Worksheets.Count
         For i = 1 To f
-            Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet = CType(excelwkb.Worksheets.Item(i), Microsoft.Office.Interop.Excel.Worksheet)
+            Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet = excelwkb.Worksheets.Item(i)
             Dim rowlater As Integer = xlSheet.UsedRange.Rows.Count
             If rowlater > 200 Then
                 ' Trims sheets whose used range exceeds 200 rows so the saved XML stays small;
@@ -33,12 +33,12 @@ Partial Public Class 考试界面
         Dim leixing As String = "0"
         Dim cate As String = ""
         Dim agrs(3) As String
-        Dim i2 As Object = excelwkb.Worksheets("Sheet1").ChartObjects(1).chart
-        title = i2.ChartTitle.Text
-        leixing = i2.type
+        Dim chart As Object = excelwkb.Worksheets("Sheet1").ChartObjects(1).chart
+        title = chart.ChartTitle.Text
+        leixing = chart.type
         ' A series formula such as =SERIES(,Sheet1!$A$2:$A$5,Sheet1!$B$2:$B$5,1) loses its "$"
         ' signs and is split on commas: item 1 is the category range and item 2 the value range.
-        cate = i2.SeriesCollection(1).Formula
+        cate = chart.SeriesCollection(1).Formula
         cate = Replace(cate, "$", "")
         agrs = Split(cate, ",")
         Dim agrst(3) As String
@@ -53,7 +53,7 @@ Partial Public Class 考试界面
         ' Joins the first category cell and the last value cell, giving "A2:B5" in the example
         ' above.
         cate = agrs(1) & ":" & agrs(2)
-        i2 = Nothing
+        chart = Nothing
         ProgressBar1.Value = 15
         excelwkb.SaveAs(appPath & "workbook1.xml", Microsoft.Office.Interop.Excel.XlFileFormat.xlXMLSpreadsheet)
         excelwkb.Close(False)
@@ -113,22 +113,22 @@ Partial Public Class 考试界面
             For j = 0 To t - 1
                 Dim x1 As XElement = xx(i).<ss:Table>(j)
                 Dim x11 As XElement = xx2(i).<ss:Table>(j)
-                Dim b As Integer = x1...<ss:Row>.Select(Function(a) a).Count
+                Dim b As Integer = x1...<ss:Row>.Count
                 ' A table with one row or none ends the table loop for that sheet.
                 If b <= 1 Then
                     Exit For
                 End If
-                Dim q As Integer = x11...<ss:Row>.Select(Function(a) a).Count
+                Dim q As Integer = x11...<ss:Row>.Count
                 Dim hight As Integer = IIf(b > q, q, b)
                 For k = 0 To hight - 1
                     If x1...<ss:Row>(k) IsNot Nothing Then
                         Dim rowq = x1...<ss:Row>(k)
                         Dim x11row = x11...<ss:Row>(k)
-                        Dim rowkuan As Integer = rowq...<ss:Data>.Select(Function(a) a).Count
-                        Dim rowkuan1 As Integer = x11row...<ss:Data>.Select(Function(a) a).Count
+                        Dim rowkuan As Integer = rowq...<ss:Data>.Count
+                        Dim rowkuan1 As Integer = x11row...<ss:Data>.Count
                         Dim kuan As Integer = IIf(rowkuan > rowkuan1, rowkuan1, rowkuan)
-                        Dim rr = rowq...<ss:Data>.Select(Function(a) a)
-                        Dim rr11 = x11row...<ss:Data>.Select(Function(a) a)
+                        Dim rr = rowq...<ss:Data>
+                        Dim rr11 = x11row...<ss:Data>
                         For jj = 0 To kuan - 1
                             Dim totalfen As Single = 0
                             ' Cells are paired by their position among Data elements, not by
@@ -141,16 +141,16 @@ Partial Public Class 考试界面
                             ' "Default". A missing StyleID compares lower and gets none.
                             If String.Compare(styleid, "Default") = 1 Then
                                 x2styleid1 = rr11(jj).Parent.<ss:StyleID>.Value
-                                Dim jsone As XElement = xdoc3...<ss:Style>.Where(Function(xss) xss.@ss:ID = x2styleid1).Select(Function(xa) xa).FirstOrDefault
+                                Dim jsone As XElement = xdoc3...<ss:Style>.Where(Function(xss) xss.@ss:ID = x2styleid1).FirstOrDefault
                                 Dim jsonecount As Integer = jsone.Elements.Elements.Count
                                 Dim jsoneitems As IEnumerable(Of XElement) = jsone.Elements.Elements
-                                Dim jstwo As XElement = xdoc11...<ss:Style>.Where(Function(xss) xss.@ss:ID = styleid).Select(Function(xa) xa).FirstOrDefault
+                                Dim jstwo As XElement = xdoc11...<ss:Style>.Where(Function(xss) xss.@ss:ID = styleid).FirstOrDefault
                                 For n = 0 To jsonecount - 1
                                     stylename = jsoneitems(n).Name.ToString
                                     stylevalue = jsoneitems(n).Value
                                     ' Every key style property that has the same name and value in
                                     ' the student's style adds its own fen.
-                                    Dim same As IEnumerable(Of XElement) = jstwo.Elements.Elements.Where(Function(a) a.Name.ToString = stylename And a.Value = stylevalue).Select(Function(a) a)
+                                    Dim same As IEnumerable(Of XElement) = jstwo.Elements.Elements.Where(Function(a) a.Name.ToString = stylename And a.Value = stylevalue)
                                     If same.Count > 0 Then
                                         totalfen = totalfen + CSng(jsoneitems(n).@ss:fen)
                                     End If
@@ -175,7 +175,7 @@ Partial Public Class 考试界面
                     value1st = xx4(i).@value
                 End If
                 ' A key chart element whose value attribute is missing counts as "".
-                Dim atributes As XElement = xx(0).<ss:chartSpace>.<ss:chart>.Elements.Where(Function(a) a.Name.ToString = array And a.@value = value1st).Select(Function(a) a).FirstOrDefault
+                Dim atributes As XElement = xx(0).<ss:chartSpace>.<ss:chart>.Elements.Where(Function(a) a.Name.ToString = array And a.@value = value1st).FirstOrDefault
                 If atributes IsNot Nothing Then
                     totalqian = totalqian + CSng(xx4(i).@fen)
                 End If
@@ -186,7 +186,7 @@ Partial Public Class 考试界面
             Dim xx3 As IEnumerable(Of XElement) = xx2(1)...<x:AutoFilterColumn>.Elements
             If xx3.Count > 0 Then
                 aa = xx3(0).Name.ToString
-                Dim v1 As IEnumerable(Of XElement) = xx(1)...<x:AutoFilterColumn>.Elements.Where(Function(a) a.Name.ToString = aa).Select(Function(b) b)
+                Dim v1 As IEnumerable(Of XElement) = xx(1)...<x:AutoFilterColumn>.Elements.Where(Function(a) a.Name.ToString = aa)
                 ' The first filter criterion needs both operator and value to match. The attribute
                 ' is read from the first matching element.
                 If v1.@x:Operator = xx3(0).@x:Operator And v1.@x:Value = xx3(0).@x:Value Then
@@ -194,7 +194,7 @@ Partial Public Class 考试界面
                 End If
                 aa = xx3(1).Name.ToString
                 v11 = xx3(1).Value
-                v1 = xx(1)...<x:AutoFilterColumn>.Elements.Where(Function(a) a.Name.ToString = aa And a.Value = v11).Select(Function(b) b)
+                v1 = xx(1)...<x:AutoFilterColumn>.Elements.Where(Function(a) a.Name.ToString = aa And a.Value = v11)
                 If v1.Count > 0 Then
                     totalqian = totalqian + CSng(xx3(1).@ss:fen)
                 End If
