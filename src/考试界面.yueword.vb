@@ -23,72 +23,72 @@ Partial Public Class 考试界面
         ' If condition resumes at the first statement within the block.
         On Error Resume Next
 
-        ' xmlo, partw and xmle are the key, whose elements carry fen attributes with the points
-        ' for each check. xmldoc, part and tore are the student document.
-        Dim xmlo As XDocument = XDocument.Load(appPath & "ti\" & stunum & "WORD4.xxx")
-        Dim partw = xmlo.<pkg:package>.<pkg:part>
+        ' keyDoc, keyParts and keyBody are the key, whose elements carry fen attributes with the
+        ' points for each check. stuDoc, stuParts and stuBody are the student document.
+        Dim keyDoc As XDocument = XDocument.Load(appPath & "ti\" & stunum & "WORD4.xxx")
+        Dim keyParts = keyDoc.<pkg:package>.<pkg:part>
 
         worddoc.SaveAs(FileName:=appPath & "word1.xml", FileFormat:=Microsoft.Office.Interop.Word.WdSaveFormat.wdFormatFlatXML)
         ' The file must be written by SaveAs and the document closed before it is loaded below.
         ' worddoc cannot be used after this point.
         worddoc.Close()
 
-        Dim xmldoc As XDocument = XDocument.Load(appPath & "word1.xml")
+        Dim stuDoc As XDocument = XDocument.Load(appPath & "word1.xml")
         ' Without the student's saved document nothing can be marked, so the score stays as it was.
-        If xmldoc Is Nothing Then Exit Sub
-        Dim part = xmldoc.<pkg:package>.<pkg:part>
+        If stuDoc Is Nothing Then Exit Sub
+        Dim stuParts = stuDoc.<pkg:package>.<pkg:part>
         Dim score As Single = 0
 
-        ' xmle and tore are the direct children of w:body (paragraphs, tables, body sectPr).
+        ' keyBody and stuBody are the direct children of w:body (paragraphs, tables, body sectPr).
         ' Queries built on them reach only those children and the paths named from them.
-        Dim xmle = partw.<pkg:xmlData>.<w:document>.<w:body>.Elements()
+        Dim keyBody = keyParts.<pkg:xmlData>.<w:document>.<w:body>.Elements()
         ' On a collection, .@name and .Value read only the first element. A missing attribute
         ' gives Nothing, and CSng(Nothing) gives 0, so a check whose key node has no fen adds
         ' nothing.
-        Dim tore = part.<pkg:xmlData>.<w:document>.<w:body>.Elements()
-        Dim pand = From item In part.<pkg:xmlData>.<w:document>...<w:cols> Where item.@w:num IsNot Nothing
-        Dim pando = From item In partw.<pkg:xmlData>.<w:document>...<w:cols> Where item.@w:num IsNot Nothing
+        Dim stuBody = stuParts.<pkg:xmlData>.<w:document>.<w:body>.Elements()
+        Dim pand = From item In stuParts.<pkg:xmlData>.<w:document>...<w:cols> Where item.@w:num IsNot Nothing
+        Dim pando = From item In keyParts.<pkg:xmlData>.<w:document>...<w:cols> Where item.@w:num IsNot Nothing
         ' Query results are never Nothing, so this test always passes and the Count tests decide.
         If pand IsNot Nothing And pando IsNot Nothing Then
             ' And does not short-circuit, so @w:num is read even from an empty list, where it is
             ' Nothing. Only the first w:cols with a num is compared on each side.
             If pand.Count > 0 And pando.Count > 0 And pand.@w:num = pando.@w:num Then
-                score = score + CSng(partw.<pkg:xmlData>.<w:document>.<w:body>.<w:sectPr>.<w:cols>.@fen)
+                score = score + CSng(keyParts.<pkg:xmlData>.<w:document>.<w:body>.<w:sectPr>.<w:cols>.@fen)
             End If
         End If
 
         ' The separator line is checked on the student side only. It pays the same key fen as the
         ' column count, so columns can earn that fen twice.
-        Dim gzna = From item In part.<pkg:xmlData>.<w:document>...<w:cols> Where item.@w:sep = "1"
+        Dim gzna = From item In stuParts.<pkg:xmlData>.<w:document>...<w:cols> Where item.@w:sep = "1"
         If gzna.Count > 0 Then
-            score = score + CSng(partw.<pkg:xmlData>.<w:document>.<w:body>.<w:sectPr>.<w:cols>.@fen)
+            score = score + CSng(keyParts.<pkg:xmlData>.<w:document>.<w:body>.<w:sectPr>.<w:cols>.@fen)
         End If
-        If xmlo.<pkg:package>.<sc>.<sc>.<neirong>.FirstOrDefault.Value = "制表符" Then
+        If keyDoc.<pkg:package>.<sc>.<sc>.<neirong>.FirstOrDefault.Value = "制表符" Then
             ' Counts tabs left in student runs directly under the body; fewer tabs left earns
             ' more.
-            Dim youre = (From item In tore.<w:r>.<w:tab> Select item).Count
-            Dim zongre = CSng(xmlo.<pkg:package>.<sc>.<sc>.<geshu>.FirstOrDefault.Value)
+            Dim youre = (From item In stuBody.<w:r>.<w:tab> Select item).Count
+            Dim zongre = CSng(keyDoc.<pkg:package>.<sc>.<sc>.<geshu>.FirstOrDefault.Value)
             If zongre > youre Then
                 ' Partial credit scales with the tabs removed. With geshu 5, 2 tabs left and fen
                 ' 4, the score is (5 - 2) * 4 / 5 = 2.4. Nothing is given when the student still
                 ' has geshu tabs or more.
-                score = score + (zongre - youre) * CSng(xmlo.<pkg:package>.<sc>.<sc>.FirstOrDefault.@fen) / zongre
+                score = score + (zongre - youre) * CSng(keyDoc.<pkg:package>.<sc>.<sc>.FirstOrDefault.@fen) / zongre
             End If
-        ElseIf xmlo.<pkg:package>.<sc>.<sc>.<neirong>.FirstOrDefault.Value = "空格" Then
+        ElseIf keyDoc.<pkg:package>.<sc>.<sc>.<neirong>.FirstOrDefault.Value = "空格" Then
             ' Nothing is given if the first student run text carries xml:space. Otherwise youre
             ' stays 0 and the full fen is paid.
-            Dim youre = (From item In tore.<w:r>.<w:t>.@xml:space Select item).Count
+            Dim youre = (From item In stuBody.<w:r>.<w:t>.@xml:space Select item).Count
             If youre = 0 Then
-                score = score + CSng(xmlo.<pkg:package>.<sc>.<sc>.FirstOrDefault.@fen)
+                score = score + CSng(keyDoc.<pkg:package>.<sc>.<sc>.FirstOrDefault.@fen)
             End If
         End If
-        gzentth = xmlo.<pkg:package>.<th>.<th>.<neirong>.FirstOrDefault.Value
-        Dim zongentb = CSng(xmlo.<pkg:package>.<th>.<th>.<geshu>.FirstOrDefault.Value)
+        gzentth = keyDoc.<pkg:package>.<th>.<th>.<neirong>.FirstOrDefault.Value
+        Dim zongentb = CSng(keyDoc.<pkg:package>.<th>.<th>.<geshu>.FirstOrDefault.Value)
         ' This is the points per replaced occurrence; fen 3 over geshu 6 gives 0.5 each.
-        Dim danentb = CSng(xmlo.<pkg:package>.<th>.<th>.@fen) / zongentb
+        Dim danentb = CSng(keyDoc.<pkg:package>.<th>.<th>.@fen) / zongentb
         ' Only run text in top-level paragraphs is searched, so text in tables, headers or footers
         ' is not counted.
-        Dim your = From item In part.<pkg:xmlData>.<w:document>.<w:body>.<w:p>.<w:r>.<w:t> Where item.Value.Contains(gzentth) Select item
+        Dim your = From item In stuParts.<pkg:xmlData>.<w:document>.<w:body>.<w:p>.<w:r>.<w:t> Where item.Value.Contains(gzentth) Select item
         For uu = 0 To your.Count - 1
             ' An occurrence pays only if its run has more than two formatting properties. The
             ' number of occurrences is limited only by the final cap of 30.
@@ -96,12 +96,12 @@ Partial Public Class 考试界面
                 score = score + danentb
             End If
         Next
-        Dim prezuo As Integer = xmle.Count
-        Dim totzuo As Integer = tore.Count
+        Dim prezuo As Integer = keyBody.Count
+        Dim totzuo As Integer = stuBody.Count
         ' weizhi is a 1-based ordinal counted only over body elements that contain at least one
         ' run text. Because blank paragraphs are skipped on both sides, extra empty lines do not
         ' shift which paragraph is compared.
-        Dim xuhhaozuo = CInt(xmlo.<pkg:package>.<yd>.<yd>.<w:p>.@weizhi.Trim)
+        Dim xuhhaozuo = CInt(keyDoc.<pkg:package>.<yd>.<yd>.<w:p>.@weizhi.Trim)
         Dim gzpitzuo As Integer = 1
         Dim gzdentzuo As Integer = 1
         Dim pitgzerzuo As String = ""
@@ -110,7 +110,7 @@ Partial Public Class 考试界面
         ' Joins all run text of the weizhi-th element with text in the student document; Exit For
         ' stops at that element.
         For tz = 0 To totzuo - 1
-            Dim gzden = tore(tz).<w:r>.<w:t>
+            Dim gzden = stuBody(tz).<w:r>.<w:t>
             Dim guz = gzden.Count
             If guz > 0 Then
                 Dim denyouzuo As Integer = tz
@@ -126,7 +126,7 @@ Partial Public Class 考试界面
 
         ' Performs the same walk over the key, so both strings come from the same ordinal slot.
         For tzz = 0 To prezuo - 1
-            Dim gzpit = xmle(tzz).<w:r>.<w:t>
+            Dim gzpit = keyBody(tzz).<w:r>.<w:t>
             Dim gzpitzui As Integer = gzpit.Count
             If gzpitzui > 0 Then
                 Dim pityouzuo As Integer = tzz
@@ -146,17 +146,17 @@ Partial Public Class 考试界面
             ' Padding with "12345" keeps Substring(0, 5) from throwing on short text; "abc"
             ' becomes "abc12". Only the first five characters after trimming are compared.
             If (pitgzerzuo.Trim & "12345").Substring(0, 5) = (dentgzerzuo.Trim & "12345").Substring(0, 5) Then
-                score = score + CSng(xmlo.<pkg:package>.<yd>.<yd>.<w:p>.<w:r>.<w:t>.@fen)
+                score = score + CSng(keyDoc.<pkg:package>.<yd>.<yd>.<w:p>.<w:r>.<w:t>.@fen)
             End If
         End If
 
         ' Only anchored (floating) pictures are checked; an inline picture scores nothing here.
-        Dim innerpicgz = tore.<w:r>.<w:drawing>.<wp:anchor>
+        Dim innerpicgz = stuBody.<w:r>.<w:drawing>.<wp:anchor>
 
         If innerpicgz.Count > 0 Then
             ' toppict is the key picture and innerpicgz is the student picture; each value comes
             ' from the first anchor.
-            Dim toppict = xmle.<w:r>.<w:drawing>.<wp:anchor>
+            Dim toppict = keyBody.<w:r>.<w:drawing>.<wp:anchor>
             Dim pwho As String = toppict.<wp:extent>.@cx
             Dim phes As String = toppict.<wp:extent>.@cy
             Dim philzerb As String = toppict.<wp:positionH>.<wp:align>.Value
@@ -189,14 +189,14 @@ Partial Public Class 考试界面
         End If
 
         ' Only tables placed directly in the body are examined.
-        If tore.<w:tr>.Count > 0 Then
+        If stuBody.<w:tr>.Count > 0 Then
             Dim tableScore As Single = 0
             ' The first key cell run with text carries the table fen.
-            Dim gzparant = (From item In xmle.<w:tr>.<w:tc>.<w:p>.<w:r> Where item.<w:t>.Value <> "" Select item).FirstOrDefault
-            If tore.<w:tr>.<w:tc>.<w:p>.<w:r>.Count > 0 Then
-                Dim heng As Integer = tore.<w:tr>.<w:tc>.<w:p>.Count
-                Dim zong As Integer = xmle.<w:tr>.<w:tc>.<w:p>.Count
-                Dim xiang = From item In tore.<w:tr>.<w:tc>.<w:p>.<w:r> Where item.<w:t>.Value <> "" Select item
+            Dim gzparant = (From item In keyBody.<w:tr>.<w:tc>.<w:p>.<w:r> Where item.<w:t>.Value <> "" Select item).FirstOrDefault
+            If stuBody.<w:tr>.<w:tc>.<w:p>.<w:r>.Count > 0 Then
+                Dim heng As Integer = stuBody.<w:tr>.<w:tc>.<w:p>.Count
+                Dim zong As Integer = keyBody.<w:tr>.<w:tc>.<w:p>.Count
+                Dim xiang = From item In stuBody.<w:tr>.<w:tc>.<w:p>.<w:r> Where item.<w:t>.Value <> "" Select item
                 If xiang.<w:t>.Count > 0 Then
                     If xiang.<w:t>.Value.Trim = gzparant.<w:t>.Value.Trim Then
                         ' Each payment is half the key fen; for example, fen 2 gives 1. It is paid
@@ -212,16 +212,16 @@ Partial Public Class 考试界面
                 End If
             End If
             ' Compares the vertical alignment of the first cell that has one on each side.
-            Dim gzvalign As String = xmle.<w:tr>.<w:tc>.<w:tcPr>.<w:vAlign>.@w:val
-            If tore.<w:tr>.<w:tc>.<w:tcPr>.<w:vAlign>.@w:val = gzvalign Then
-                score = score + CSng(xmle.<w:tr>.<w:tc>.<w:tcPr>.<w:vAlign>.@fen)
+            Dim gzvalign As String = keyBody.<w:tr>.<w:tc>.<w:tcPr>.<w:vAlign>.@w:val
+            If stuBody.<w:tr>.<w:tc>.<w:tcPr>.<w:vAlign>.@w:val = gzvalign Then
+                score = score + CSng(keyBody.<w:tr>.<w:tc>.<w:tcPr>.<w:vAlign>.@fen)
             End If
-            If tore.<w:tr>.<w:trPr>.<w:trHeight>.Count > 0 Then
+            If stuBody.<w:tr>.<w:trPr>.<w:trHeight>.Count > 0 Then
                 ' Row height is taken from the last row with properties on each side, and w:val is
                 ' in twips.
-                Dim gzheight As String = xmle.<w:tr>.<w:trPr>.LastOrDefault.<w:trHeight>.@w:val
-                If tore.<w:tr>.<w:trPr>.LastOrDefault.<w:trHeight>.@w:val = gzheight Then
-                    score = score + CSng(xmle.<w:tr>.<w:trPr>.LastOrDefault.<w:trHeight>.@fen)
+                Dim gzheight As String = keyBody.<w:tr>.<w:trPr>.LastOrDefault.<w:trHeight>.@w:val
+                If stuBody.<w:tr>.<w:trPr>.LastOrDefault.<w:trHeight>.@w:val = gzheight Then
+                    score = score + CSng(keyBody.<w:tr>.<w:trPr>.LastOrDefault.<w:trHeight>.@fen)
                 End If
             Else
                 score = score + tableScore
@@ -230,103 +230,103 @@ Partial Public Class 考试界面
 
         ' The student must have a paragraph mark font somewhere in a body paragraph before any
         ' paragraph formatting is scored.
-        If tore.<w:pPr>.<w:rPr>.<w:rFonts>.Count > 0 Then
-            Dim gzjc As String = xmle.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
+        If stuBody.<w:pPr>.<w:rPr>.<w:rFonts>.Count > 0 Then
+            Dim gzjc As String = keyBody.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
             ' Key font and size are read from paragraph mark properties (pPr/rPr), but the
             ' student's are read from run properties below. Each side uses its first occurrence.
-            Dim gzfont As String = xmle.<w:pPr>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:eastAsia
+            Dim gzfont As String = keyBody.<w:pPr>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:eastAsia
             ' w:sz is in half-points, so 24 means 12 pt.
-            Dim gzsize As String = xmle.<w:pPr>.<w:rPr>.<w:sz>.FirstOrDefault.@w:val
-            Dim gzbefore As String = xmle.<w:pPr>.<w:spacing>.FirstOrDefault.@w:before
-            Dim gzafter As String = xmle.<w:pPr>.<w:spacing>.FirstOrDefault.@w:afterLines
-            If tore.<w:pPr>.<w:jc>.Count > 0 Then
-                Dim tojc As String = tore.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
+            Dim gzsize As String = keyBody.<w:pPr>.<w:rPr>.<w:sz>.FirstOrDefault.@w:val
+            Dim gzbefore As String = keyBody.<w:pPr>.<w:spacing>.FirstOrDefault.@w:before
+            Dim gzafter As String = keyBody.<w:pPr>.<w:spacing>.FirstOrDefault.@w:afterLines
+            If stuBody.<w:pPr>.<w:jc>.Count > 0 Then
+                Dim tojc As String = stuBody.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                 If gzjc = tojc Then
-                    score = score + CSng(xmle.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
+                    score = score + CSng(keyBody.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
                 End If
             End If
-            If tore.<w:r>.<w:rPr>.<w:rFonts>.Count > 0 Then
-                Dim tofont As String = tore.<w:r>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:eastAsia
+            If stuBody.<w:r>.<w:rPr>.<w:rFonts>.Count > 0 Then
+                Dim tofont As String = stuBody.<w:r>.<w:rPr>.<w:rFonts>.FirstOrDefault.@w:eastAsia
                 If gzfont = tofont Then
-                    score = score + CSng(xmle.<w:r>.<w:rPr>.<w:rFonts>.FirstOrDefault.@fen)
+                    score = score + CSng(keyBody.<w:r>.<w:rPr>.<w:rFonts>.FirstOrDefault.@fen)
                 End If
             End If
-            If tore.<w:r>.<w:rPr>.<w:sz>.Count > 0 Then
-                Dim tosize As String = tore.<w:r>.<w:rPr>.<w:sz>.FirstOrDefault.@w:val
+            If stuBody.<w:r>.<w:rPr>.<w:sz>.Count > 0 Then
+                Dim tosize As String = stuBody.<w:r>.<w:rPr>.<w:sz>.FirstOrDefault.@w:val
                 If gzsize = tosize Then
-                    score = score + CSng(xmle.<w:r>.<w:rPr>.<w:sz>.FirstOrDefault.@fen)
+                    score = score + CSng(keyBody.<w:r>.<w:rPr>.<w:sz>.FirstOrDefault.@fen)
                 End If
             End If
-            If tore.<w:pPr>.<w:spacing>.Count > 0 Then
-                Dim tobefore As String = tore.<w:pPr>.<w:spacing>.FirstOrDefault.@w:before
+            If stuBody.<w:pPr>.<w:spacing>.Count > 0 Then
+                Dim tobefore As String = stuBody.<w:pPr>.<w:spacing>.FirstOrDefault.@w:before
                 ' An empty student value is skipped, so two absent values cannot count as a match.
                 If tobefore <> "" Then
                     If gzbefore = tobefore Then
                         ' Spacing before and afterLines both pay the same spacing fen.
-                        score = score + CSng(xmle.<w:pPr>.<w:spacing>.FirstOrDefault.@fen)
+                        score = score + CSng(keyBody.<w:pPr>.<w:spacing>.FirstOrDefault.@fen)
                     End If
                 End If
             End If
-            If tore.<w:pPr>.<w:spacing>.Count > 0 Then
-                Dim toafter As String = tore.<w:pPr>.<w:spacing>.FirstOrDefault.@w:afterLines
+            If stuBody.<w:pPr>.<w:spacing>.Count > 0 Then
+                Dim toafter As String = stuBody.<w:pPr>.<w:spacing>.FirstOrDefault.@w:afterLines
                 If toafter <> "" Then
                     If gzafter = toafter Then
-                        score = score + CSng(xmle.<w:pPr>.<w:spacing>.FirstOrDefault.@fen)
+                        score = score + CSng(keyBody.<w:pPr>.<w:spacing>.FirstOrDefault.@fen)
                     End If
                 End If
             End If
         End If
 
-        Dim gzleft As String = xmle.<w:pgMar>.@w:left
-        Dim gzright As String = xmle.<w:pgMar>.@w:right
-        Dim gztop As String = xmle.<w:pgMar>.@w:top
-        Dim gzbottom As String = xmle.<w:pgMar>.@w:bottom
-        Dim gzwidth As String = xmle.<w:pgSz>.@w:w
-        Dim toleft As String = tore.<w:pgMar>.@w:left
-        Dim toright As String = tore.<w:pgMar>.@w:right
-        Dim totop As String = tore.<w:pgMar>.@w:top
-        Dim tobottom As String = tore.<w:pgMar>.@w:bottom
-        Dim towidth As String = tore.<w:pgSz>.@w:w
+        Dim gzleft As String = keyBody.<w:pgMar>.@w:left
+        Dim gzright As String = keyBody.<w:pgMar>.@w:right
+        Dim gztop As String = keyBody.<w:pgMar>.@w:top
+        Dim gzbottom As String = keyBody.<w:pgMar>.@w:bottom
+        Dim gzwidth As String = keyBody.<w:pgSz>.@w:w
+        Dim toleft As String = stuBody.<w:pgMar>.@w:left
+        Dim toright As String = stuBody.<w:pgMar>.@w:right
+        Dim totop As String = stuBody.<w:pgMar>.@w:top
+        Dim tobottom As String = stuBody.<w:pgMar>.@w:bottom
+        Dim towidth As String = stuBody.<w:pgSz>.@w:w
         ' A key margin left at 1800 twips (left, right) or 1440 twips (top, bottom) scores
         ' nothing, so an unchanged default earns no points. All four margins pay the same pgMar
         ' fen.
         If gzleft <> "1800" And gzleft = toleft Then
-            score = score + CSng(xmle.<w:pgMar>.@fen)
+            score = score + CSng(keyBody.<w:pgMar>.@fen)
         End If
         If gzright <> "1800" And gzright = toright Then
-            score = score + CSng(xmle.<w:pgMar>.@fen)
+            score = score + CSng(keyBody.<w:pgMar>.@fen)
         End If
         If gztop <> "1440" And gztop = totop Then
-            score = score + CSng(xmle.<w:pgMar>.@fen)
+            score = score + CSng(keyBody.<w:pgMar>.@fen)
         End If
         If gzbottom <> "1440" And gzbottom = tobottom Then
-            score = score + CSng(xmle.<w:pgMar>.@fen)
+            score = score + CSng(keyBody.<w:pgMar>.@fen)
         End If
         ' Page width is compared without the default exclusion.
         If gzwidth = towidth Then
-            score = score + CSng(xmle.<w:pgSz>.@fen)
+            score = score + CSng(keyBody.<w:pgSz>.@fen)
         End If
 
         head = ""
         ' type2 picks which reference is checked: the first-page one, or otherwise the even-page
         ' one.
-        If xmlo.<pkg:package>.<ymyj>.<ymyj>.<type2>.Value.Trim = "首页不同" Then
+        If keyDoc.<pkg:package>.<ymyj>.<ymyj>.<type2>.Value.Trim = "首页不同" Then
             head = "first"
         Else
             head = "even"
         End If
 
         ' leixing chooses whether the footer or the header is scored.
-        If xmlo.<pkg:package>.<ymyj>.<ymyj>.<leixing>.Value.Trim = "页脚" Then
+        If keyDoc.<pkg:package>.<ymyj>.<ymyj>.<leixing>.Value.Trim = "页脚" Then
             ' The footer is found by following the footerReference r:id into the Relationships
             ' part, then to the package part named "/word/" plus its Target.
-            prefer = (From item In tore...<w:footerReference> Where item.@w:type = head).FirstOrDefault
-            nowfer = (From item In xmle...<w:footerReference> Where item.@w:type = head).FirstOrDefault
+            prefer = (From item In stuBody...<w:footerReference> Where item.@w:type = head).FirstOrDefault
+            nowfer = (From item In keyBody...<w:footerReference> Where item.@w:type = head).FirstOrDefault
             If prefer IsNot Nothing Then
-                prerela = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where prefer.@r:id = item.@Id).FirstOrDefault
-                nowrela = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowfer.@r:id = item.@Id).FirstOrDefault
-                Dim prepart = (From item In xmldoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prerela.@Target).FirstOrDefault
-                Dim nowpart = (From item In xmlo.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowrela.@Target).FirstOrDefault
+                prerela = (From item In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements() Where prefer.@r:id = item.@Id).FirstOrDefault
+                nowrela = (From item In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowfer.@r:id = item.@Id).FirstOrDefault
+                Dim prepart = (From item In stuDoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prerela.@Target).FirstOrDefault
+                Dim nowpart = (From item In keyDoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowrela.@Target).FirstOrDefault
                 If prepart.<pkg:xmlData>.<w:ftr>.Count > 0 Then
                     ' A page-number footer may wrap its paragraph in a content control (w:sdt).
                     ' Without a top-level sdt, this fallback selects sdtContent elements, not
@@ -370,7 +370,7 @@ Partial Public Class 考试界面
                     End If
                     ' A geshi of "对齐格式" scores alignment; any other value scores the footer font
                     ' (rFonts ascii).
-                    If xmlo.<pkg:package>.<ymyj>.<ymyj>.<geshi>.Value.Trim = "对齐格式" Then
+                    If keyDoc.<pkg:package>.<ymyj>.<ymyj>.<geshi>.Value.Trim = "对齐格式" Then
                         If nowfoot.<w:pPr>.<w:jc>.Count > 0 Then
                             prealign = nowfoot.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                             If prefoot.<w:pPr>.<w:jc>.Count > 0 Then
@@ -419,13 +419,13 @@ Partial Public Class 考试界面
             End If
             ' This second footer pass follows the same reference and adds to the first, so one
             ' footer can score in both passes.
-            prefer2 = (From item In tore...<w:footerReference> Where item.@w:type = head).FirstOrDefault
-            nowfer2 = (From item In xmle...<w:footerReference> Where item.@w:type = head).FirstOrDefault
+            prefer2 = (From item In stuBody...<w:footerReference> Where item.@w:type = head).FirstOrDefault
+            nowfer2 = (From item In keyBody...<w:footerReference> Where item.@w:type = head).FirstOrDefault
             If prefer2 IsNot Nothing Then
-                prerela2 = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where prefer2.@r:id = item.@Id).FirstOrDefault
-                nowrela2 = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowfer2.@r:id = item.@Id).FirstOrDefault
-                Dim prepart2 = (From item In xmldoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prerela2.@Target).FirstOrDefault
-                Dim nowpart2 = (From item In xmlo.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowrela2.@Target).FirstOrDefault
+                prerela2 = (From item In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements() Where prefer2.@r:id = item.@Id).FirstOrDefault
+                nowrela2 = (From item In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowfer2.@r:id = item.@Id).FirstOrDefault
+                Dim prepart2 = (From item In stuDoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prerela2.@Target).FirstOrDefault
+                Dim nowpart2 = (From item In keyDoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowrela2.@Target).FirstOrDefault
                 If prepart2.<pkg:xmlData>.<w:ftr>.Count > 0 Then
                     Dim prefoot2 = prepart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>
                     If prepart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.Count <= 0 Then
@@ -446,14 +446,14 @@ Partial Public Class 考试界面
                             score = score + CSng(nowfoot2.<w:r>.<w:t>.FirstOrDefault.@fen)
                         End If
                     End If
-                    If xmlo.<pkg:package>.<ymyj>.<ymyj>.<geshi>.Value.Trim = "对齐格式" Then
+                    If keyDoc.<pkg:package>.<ymyj>.<ymyj>.<geshi>.Value.Trim = "对齐格式" Then
                         If prepart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.Count > 0 Then
                             If prepart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.Count > 0 Then
                                 ' With no direct jc, the student alignment is inherited from its
                                 ' paragraph style, looked up in the student's styles part.
                                 If prepart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:jc>.Count = 0 Then
                                     prestyle = prepart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
-                                    Dim prestyledef = (From item In xmldoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = prestyle).FirstOrDefault
+                                    Dim prestyledef = (From item In stuDoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = prestyle).FirstOrDefault
                                     prealign2 = prestyledef.<w:pPr>.<w:jc>.@w:val
                                 Else
                                     prealign2 = prepart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
@@ -463,13 +463,13 @@ Partial Public Class 考试界面
                                     If nowalign2 = prealign2 And prealign2 <> "" Then
                                         score = score + CSng(nowpart2.<pkg:xmlData>.<w:ftr>.<w:sdt>.<w:sdtContent>.<w:p>.<w:pPr>.<w:jc>.@fen)
                                         ' A matching alignment also pays the ymyj fen.
-                                        score = score + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
+                                        score = score + CSng(keyDoc.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
                                     End If
                                 ElseIf nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count > 0 Then
                                     nowalign2 = nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                                     If nowalign2 = prealign2 And prealign2 <> "" Then
                                         score = score + CSng(nowpart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.FirstOrDefault.@fen)
-                                        score = score + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
+                                        score = score + CSng(keyDoc.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
                                     End If
                                 End If
                             End If
@@ -478,7 +478,7 @@ Partial Public Class 考试界面
                             If prepart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:jc>.Count = 0 Then
                                 If prepart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:pStyle>.Count > 0 Then
                                     prestyle2 = prepart2.<pkg:xmlData>.<w:ftr>.<w:p>.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
-                                    Dim prestyledef2 = (From item In xmldoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = prestyle2).FirstOrDefault
+                                    Dim prestyledef2 = (From item In stuDoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = prestyle2).FirstOrDefault
                                     prealign2 = prestyledef2.<w:pPr>.<w:jc>.@w:val
                                 Else
                                     ' If there is neither a direct jc nor a paragraph style, no
@@ -496,7 +496,7 @@ Partial Public Class 考试界面
                                     End If
                                 End If
                                 If nowalign2 = prealign2 And prealign2 <> "" Then
-                                    score = score + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
+                                    score = score + CSng(keyDoc.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
                                 End If
                             End If
                         End If
@@ -522,13 +522,13 @@ Partial Public Class 考试界面
                 End If
             End If
         Else
-            prehdr = (From item In tore...<w:headerReference> Where item.@w:type = head).FirstOrDefault
-            nowhdr = (From item In xmle...<w:headerReference> Where item.@w:type = head).FirstOrDefault
+            prehdr = (From item In stuBody...<w:headerReference> Where item.@w:type = head).FirstOrDefault
+            nowhdr = (From item In keyBody...<w:headerReference> Where item.@w:type = head).FirstOrDefault
             If prehdr IsNot Nothing Then
-                prehdrrela = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where prehdr.@r:id = item.@Id).FirstOrDefault
-                nowhdrrela = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowhdr.@r:id = item.@Id).FirstOrDefault
-                Dim prehdrpart = (From item In xmldoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prehdrrela.@Target).FirstOrDefault
-                Dim nowhdrpart = (From item In xmlo.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowhdrrela.@Target).FirstOrDefault
+                prehdrrela = (From item In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements() Where prehdr.@r:id = item.@Id).FirstOrDefault
+                nowhdrrela = (From item In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements() Where nowhdr.@r:id = item.@Id).FirstOrDefault
+                Dim prehdrpart = (From item In stuDoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prehdrrela.@Target).FirstOrDefault
+                Dim nowhdrpart = (From item In keyDoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowhdrrela.@Target).FirstOrDefault
                 If prehdrpart.<pkg:xmlData>.<w:hdr>.Count > 0 Then
                     Dim nowhdrp = nowhdrpart.<pkg:xmlData>.<w:hdr>.<w:p>
                     Dim prehdrp = prehdrpart.<pkg:xmlData>.<w:hdr>.<w:p>
@@ -564,7 +564,7 @@ Partial Public Class 考试界面
                             End If
                         End If
                     End If
-                    If xmlo.<pkg:package>.<ymyj>.<ymyj>.<geshi>.Value.Trim = "对齐格式" Then
+                    If keyDoc.<pkg:package>.<ymyj>.<ymyj>.<geshi>.Value.Trim = "对齐格式" Then
                         If nowhdrp.<w:pPr>.<w:jc>.Count > 0 Then
                             nowhdralign = nowhdrp.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
                         Else
@@ -601,13 +601,13 @@ Partial Public Class 考试界面
 
         ' This runs for footer tasks too. It scores only when both documents have a header of the
         ' selected type.
-        gzhen = (From item In tore...<w:headerReference> Where item.@w:type = head).FirstOrDefault
-        gztol = (From item In xmle...<w:headerReference> Where item.@w:type = head).FirstOrDefault
+        gzhen = (From item In stuBody...<w:headerReference> Where item.@w:type = head).FirstOrDefault
+        gztol = (From item In keyBody...<w:headerReference> Where item.@w:type = head).FirstOrDefault
         If gzhen IsNot Nothing And gztol IsNot Nothing Then
-            prehdrrela2 = (From item In part.<pkg:xmlData>.<rel:Relationships>.Elements() Where gzhen.@r:id = item.@Id).FirstOrDefault
-            nowhdrrela2 = (From item In partw.<pkg:xmlData>.<rel:Relationships>.Elements() Where gztol.@r:id = item.@Id).FirstOrDefault
-            Dim prehdrpart2 = (From item In xmldoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prehdrrela2.@Target).FirstOrDefault
-            Dim nowhdrpart2 = (From item In xmlo.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowhdrrela2.@Target).FirstOrDefault
+            prehdrrela2 = (From item In stuParts.<pkg:xmlData>.<rel:Relationships>.Elements() Where gzhen.@r:id = item.@Id).FirstOrDefault
+            nowhdrrela2 = (From item In keyParts.<pkg:xmlData>.<rel:Relationships>.Elements() Where gztol.@r:id = item.@Id).FirstOrDefault
+            Dim prehdrpart2 = (From item In stuDoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & prehdrrela2.@Target).FirstOrDefault
+            Dim nowhdrpart2 = (From item In keyDoc.<pkg:package>.<pkg:part> Where item.@pkg:name = "/word/" & nowhdrrela2.@Target).FirstOrDefault
             If prehdrpart2.<pkg:xmlData>.<w:hdr>.Count > 0 Then
                 Dim prehdrp2 = prehdrpart2.<pkg:xmlData>.<w:hdr>.<w:p>
                 Dim nowhdrp2 = nowhdrpart2.<pkg:xmlData>.<w:hdr>.<w:p>
@@ -616,16 +616,16 @@ Partial Public Class 考试界面
                 If nowhdrt.Value = prehdrt.Value And prehdrt.Value <> "" Then
                     ' Matching non-empty header text pays both the text fen and the ymyj fen.
                     score = score + CSng(nowhdrt.@fen)
-                    score = score + CSng(xmlo.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
+                    score = score + CSng(keyDoc.<pkg:package>.<ymyj>.<ymyj>.FirstOrDefault.@fen)
                 End If
                 Dim prehdralign3 As String = ""
                 Dim nowhdralign3 As String = ""
-                If xmlo.<pkg:package>.<ymyj>.<ymyj>.<geshi>.Value.Trim = "对齐格式" Then
+                If keyDoc.<pkg:package>.<ymyj>.<ymyj>.<geshi>.Value.Trim = "对齐格式" Then
                     If prehdrp2.<w:pPr>.Count > 0 Then
                         ' With no direct jc, the student alignment comes from its paragraph style.
                         If prehdrp2.<w:pPr>.<w:jc>.Count = 0 Then
                             prehdrstyle = prehdrp2.<w:pPr>.<w:pStyle>.FirstOrDefault.@w:val
-                            Dim prehdrstyledef = (From item In xmldoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = prehdrstyle).FirstOrDefault
+                            Dim prehdrstyledef = (From item In stuDoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = prehdrstyle).FirstOrDefault
                             prehdralign3 = prehdrstyledef.<w:pPr>.<w:jc>.@w:val
                         Else
                             prehdralign3 = prehdrp2.<w:pPr>.<w:jc>.FirstOrDefault.@w:val
@@ -646,10 +646,10 @@ Partial Public Class 考试界面
         End If
 
         ' Some student style must set a run font before any style checks are scored.
-        If xmldoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style>.<w:rPr>.<w:rFonts>.Count > 0 Then
+        If stuDoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style>.<w:rPr>.<w:rFonts>.Count > 0 Then
             ' Both sides are compared on the style whose styleId is "a".
-            Dim gzstyle = (From item In xmlo.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = "a").FirstOrDefault
-            Dim tostyle = (From item In xmldoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = "a").FirstOrDefault
+            Dim gzstyle = (From item In keyDoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = "a").FirstOrDefault
+            Dim tostyle = (From item In stuDoc.<pkg:package>.<pkg:part>.<pkg:xmlData>.<w:styles>.<w:style> Where item.@w:styleId = "a").FirstOrDefault
             Dim gzeastasia As String = gzstyle.<w:rPr>.<w:rFonts>.@w:eastAsia
             Dim gzsz As String = gzstyle.<w:rPr>.<w:sz>.@w:val
             Dim gzfirstline As String = gzstyle.<w:pPr>.<w:ind>.@w:firstLine
